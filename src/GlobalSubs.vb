@@ -106,4 +106,12 @@ Module GlobalSubs
         Next chr
     End Function
     Public oApp As Microsoft.Office.Interop.Excel.Application
+    ' The loaded language file, the language names offered by FrmLang and where both come from.
+    Public xmlDoc As New System.Xml.XmlDocument
+    Public ExcelLanguages As New List(Of String)
+    Public GetLanguagesUrl As String = ""
+    Public GetXMLUrl As String = ""
+    Public selectedLanguage As String = ""
+    Public globalRibbonUI As Microsoft.Office.Core.IRibbonUI
+    Public globalRibbonObj As Ribbon1
 End Module

@@ -52,6 +52,7 @@ Partial Class Ribbon1
         Me.Separator2 = Me.Factory.CreateRibbonSeparator()
         Me.btnMbModeSubmit = Me.Factory.CreateRibbonButton()
         Me.btnMbProxySet = Me.Factory.CreateRibbonButton()
+        Me.btnMbLang = Me.Factory.CreateRibbonButton()
         Me.frmschduler = Me.Factory.CreateRibbonButton()
         Me.Separator3 = Me.Factory.CreateRibbonSeparator()
         Me.btnMbIDemo = Me.Factory.CreateRibbonButton()
@@ -64,6 +65,7 @@ Partial Class Ribbon1
         Me.btnTbGetBalance = Me.Factory.CreateRibbonButton()
         Me.btnTbModeSubmit = Me.Factory.CreateRibbonButton()
         Me.btnTbProxySet = Me.Factory.CreateRibbonButton()
+        Me.btnTbLangSet = Me.Factory.CreateRibbonButton()
         Me.tabSelvalia.SuspendLayout()
         Me.grpMenu.SuspendLayout()
         Me.grpToolBar.SuspendLayout()
@@ -94,6 +96,7 @@ Partial Class Ribbon1
         Me.Menu1.Items.Add(Me.Separator2)
         Me.Menu1.Items.Add(Me.btnMbModeSubmit)
         Me.Menu1.Items.Add(Me.btnMbProxySet)
+        Me.Menu1.Items.Add(Me.btnMbLang)
         Me.Menu1.Items.Add(Me.frmschduler)
         Me.Menu1.Items.Add(Me.Separator3)
         Me.Menu1.Items.Add(Me.btnMbIDemo)
@@ -147,6 +150,12 @@ Partial Class Ribbon1
         Me.btnMbProxySet.Name = "btnMbProxySet"
         Me.btnMbProxySet.ShowImage = True
         '
+        'btnMbLang
+        '
+        Me.btnMbLang.Label = "Language Theme"
+        Me.btnMbLang.Name = "btnMbLang"
+        Me.btnMbLang.ShowImage = True
+        '
         'frmschduler
         '
         Me.frmschduler.Label = "Scheduler"
@@ -187,6 +196,7 @@ Partial Class Ribbon1
         Me.ButtonGroup1.Items.Add(Me.btnTbGetBalance)
         Me.ButtonGroup1.Items.Add(Me.btnTbModeSubmit)
         Me.ButtonGroup1.Items.Add(Me.btnTbProxySet)
+        Me.ButtonGroup1.Items.Add(Me.btnTbLangSet)
         Me.ButtonGroup1.Name = "ButtonGroup1"
         '
         'btnTbSendSms
@@ -218,6 +228,12 @@ Partial Class Ribbon1
         Me.btnTbProxySet.Label = "Proxy Settings"
         Me.btnTbProxySet.Name = "btnTbProxySet"
         Me.btnTbProxySet.ShowImage = True
+        '
+        'btnTbLangSet
+        '
+        Me.btnTbLangSet.Label = "Language"
+        Me.btnTbLangSet.Name = "btnTbLangSet"
+        Me.btnTbLangSet.ShowImage = True
         '
         'Ribbon1
         '
@@ -258,6 +274,8 @@ Partial Class Ribbon1
     Friend WithEvents ButtonGroup1 As Microsoft.Office.Tools.Ribbon.RibbonButtonGroup
     Friend WithEvents btnTbProxySet As Microsoft.Office.Tools.Ribbon.RibbonButton
     Friend WithEvents frmschduler As Microsoft.Office.Tools.Ribbon.RibbonButton
+    Friend WithEvents btnMbLang As Microsoft.Office.Tools.Ribbon.RibbonButton
+    Friend WithEvents btnTbLangSet As Microsoft.Office.Tools.Ribbon.RibbonButton
 End Class
 
 Partial Class ThisRibbonCollection

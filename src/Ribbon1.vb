@@ -1,201 +1,241 @@
-Public Class Ribbon1
+Imports Microsoft.Office.Tools.Ribbon
+Imports System.Windows.Forms
+Partial Public Class Ribbon1
 
-    ''' <summary>
-    ''' The toolbar actions stay disabled until login. The menu versions stay enabled because they
-    ''' ask for a login themselves when needed.
-    ''' </summary>
-    Private Sub Ribbon1_Load(sender As System.Object, e As Microsoft.Office.Tools.Ribbon.RibbonUIEventArgs) Handles MyBase.Load
-        btnTbSendSms.Enabled = False
-        btnTbDr.Enabled = False
-        btnTbGetBalance.Enabled = False
-        btnTbModeSubmit.Enabled = False
-        btnMbLogin.Enabled = True
-        btnMbLogout.Enabled = False
+    Private Sub Ribbon1_Load(ByVal sender As System.Object, ByVal e As Microsoft.Office.Tools.Ribbon.RibbonUIEventArgs) Handles MyBase.Load
+        ' Toolbar actions start disabled. Logging in through the menu enables send, report and
+        ' balance, while mode download stays disabled here.
+        Me.btnTbSendSms.Enabled = False
+        Me.btnTbDr.Enabled = False
+        Me.btnTbGetBalance.Enabled = False
+        Me.btnTbModeSubmit.Enabled = False
+
+        Me.btnMbLogin.Enabled = True
+        Me.btnMbLogout.Enabled = False
+
+        ' The ribbon UI and this ribbon are kept globally so code outside the ribbon can reach
+        ' them.
+        GlobalSubs.globalRibbonUI = e.RibbonUI
+        GlobalSubs.globalRibbonObj = Me
+
     End Sub
 
-    Private Sub btnMbLogin_Click(sender As System.Object, e As Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs) Handles btnMbLogin.Click
-
-        Dim fmLogin As New FrmLogin
+    Private Sub btnMbLogin_Click(ByVal sender As System.Object, ByVal e As Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs) Handles btnMbLogin.Click
+        Dim frmObj As New FrmLogin
         Try
-            fmLogin.ShowDialog()
+            ' ShowDialog blocks, so the login flag is read only after the login form has closed.
+            frmObj.ShowDialog()
 
-            ' ShowDialog is modal, so this flag is read only after the login form has closed.
-            If IsUserLoggedIn = True Then
-                btnTbSendSms.Enabled = True
-                btnTbDr.Enabled = True
-                btnTbGetBalance.Enabled = True
-                btnTbModeSubmit.Enabled = True
-                btnMbLogin.Enabled = False
-                btnMbLogout.Enabled = True
+            If GlobalSubs.IsUserLoggedIn Then
+                Me.btnTbSendSms.Enabled = True
+
+                Me.btnTbDr.Enabled = True
+                Me.btnTbGetBalance.Enabled = True
+
+                Me.btnMbLogin.Enabled = False
+                Me.btnMbLogout.Enabled = True
+
             End If
+
         Catch ex As Exception
-            fmLogin.Dispose()
+            frmObj.Dispose()
             MsgBox(ex.ToString)
         End Try
-
     End Sub
 
-    Private Sub btnMbSendSms_Click(sender As System.Object, e As Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs) Handles btnMbSendSms.Click, btnTbSendSms.Click
-        Dim fmLogin As FrmLogin
+    Public Sub ChangeRibbonLables()
+        Try
+            ' Each label takes the text of the first matching node in the loaded language
+            ' document, or the English default if there is none. Any exception stops the remaining
+            ' labels, leaving them as they were.
+            Me.btnTbSendSms.Label = If(GlobalSubs.xmlDoc.SelectNodes("//SendSMS")(0) Is Nothing, "Send SMS", GlobalSubs.xmlDoc.SelectNodes("//SendSMS")(0).InnerText)
+            Me.btnTbDr.Label = If(GlobalSubs.xmlDoc.SelectNodes("//DeliveryReports")(0) Is Nothing, "Delivery Report", GlobalSubs.xmlDoc.SelectNodes("//DeliveryReports")(0).InnerText)
+            Me.btnTbGetBalance.Label = If(GlobalSubs.xmlDoc.SelectNodes("//GetCreditBalance")(0) Is Nothing, "Get Credits Balance", GlobalSubs.xmlDoc.SelectNodes("//GetCreditBalance")(0).InnerText)
 
-        ' frmSendSMS is one shared instance reused across clicks. A disposed form cannot be shown
-        ' again, so a new one replaces it here.
+            Me.btnTbProxySet.Label = If(GlobalSubs.xmlDoc.SelectNodes("//ProxySettings")(0) Is Nothing, "Proxy Settings", GlobalSubs.xmlDoc.SelectNodes("//ProxySettings")(0).InnerText)
+            Me.btnTbLangSet.Label = If(GlobalSubs.xmlDoc.SelectNodes("//Language")(0) Is Nothing, "Language", GlobalSubs.xmlDoc.SelectNodes("//Language")(0).InnerText)
+
+            Me.btnMbLogin.Label = If(GlobalSubs.xmlDoc.SelectNodes("//Login")(0) Is Nothing, "Login", GlobalSubs.xmlDoc.SelectNodes("//Login")(0).InnerText)
+            Me.btnMbSendSms.Label = If(GlobalSubs.xmlDoc.SelectNodes("//SendSMS")(0) Is Nothing, "Send SMS", GlobalSubs.xmlDoc.SelectNodes("//SendSMS")(0).InnerText)
+            Me.btnMbDr.Label = If(GlobalSubs.xmlDoc.SelectNodes("//DeliveryReports")(0) Is Nothing, "Delivery Report", GlobalSubs.xmlDoc.SelectNodes("//DeliveryReports")(0).InnerText)
+
+            Me.btnMbGetBalance.Label = If(GlobalSubs.xmlDoc.SelectNodes("//GetCreditBalance")(0) Is Nothing, "Get Credits Balance", GlobalSubs.xmlDoc.SelectNodes("//GetCreditBalance")(0).InnerText)
+            Me.btnMbProxySet.Label = If(GlobalSubs.xmlDoc.SelectNodes("//ProxySettings")(0) Is Nothing, "Proxy Settings", GlobalSubs.xmlDoc.SelectNodes("//ProxySettings")(0).InnerText)
+            Me.frmschduler.Label = If(GlobalSubs.xmlDoc.SelectNodes("//Scheduler")(0) Is Nothing, "Scheduler", GlobalSubs.xmlDoc.SelectNodes("//Scheduler")(0).InnerText)
+            Me.btnMbLang.Label = If(GlobalSubs.xmlDoc.SelectNodes("//Language")(0) Is Nothing, "Language", GlobalSubs.xmlDoc.SelectNodes("//Language")(0).InnerText)
+            Me.btnMbIDemo.Label = If(GlobalSubs.xmlDoc.SelectNodes("//InteractiveDemo")(0) Is Nothing, "Interactive Demo", GlobalSubs.xmlDoc.SelectNodes("//InteractiveDemo")(0).InnerText)
+            Me.btnMbLogout.Label = If(GlobalSubs.xmlDoc.SelectNodes("//LogOut")(0) Is Nothing, "Logout", GlobalSubs.xmlDoc.SelectNodes("//LogOut")(0).InnerText)
+
+        Catch ex As Exception
+
+        End Try
+    End Sub
+
+    Private Sub btnMbSendSms_Click(ByVal sender As System.Object, ByVal e As Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs) Handles btnMbSendSms.Click, btnTbSendSms.Click
+        ' One send form is reused across clicks. It is rebuilt only after it has been disposed,
+        ' and if it is already open it is brought forward instead of opening a second copy.
         If frmSendSMS.IsDisposed Then
             frmSendSMS = New FrmSendSMS
         End If
-
-        ' Created is true while the form is open, so a second click brings the open form to the
-        ' front instead of opening another copy.
         If frmSendSMS.Created Then
             frmSendSMS.BringToFront()
-        Else
-            If IsUserLoggedIn = False Then
-                fmLogin = New FrmLogin
-                fmLogin.ShowDialog()
-            End If
-
-            Try
-                If oApp.ActiveWorkbook Is Nothing Then
-                    MsgBox("Work book does not exit. Please check", MsgBoxStyle.Critical, "SelvaLia.com")
-                    Exit Sub
-                End If
-                frmSendSMS.Show()
-                frmSendSMS.ExcelObj(oApp)
-            Catch ex As Exception
-                ' Disposing the shared form here means the next click builds a fresh one at the
-                ' check above.
-                frmSendSMS.Dispose()
-                MsgBox(ex.ToString)
-            End Try
+            Exit Sub
         End If
-    End Sub
-
-    Private Sub btnMbDr_Click(sender As System.Object, e As Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs) Handles btnMbDr.Click, btnTbDr.Click
-        Dim fmDr As New FrmDR
+        ' The login dialog is offered when logged out, and the workbook check below runs whatever
+        ' its outcome.
+        If Not GlobalSubs.IsUserLoggedIn Then
+            Dim frmLoginObj As New FrmLogin
+            frmLoginObj.ShowDialog()
+        End If
         Try
-            If oApp.ActiveWorkbook Is Nothing Then
+            If GlobalSubs.oApp.ActiveWorkbook Is Nothing Then
                 MsgBox("Work book does not exit. Please check", MsgBoxStyle.Critical, "SelvaLia.com")
                 Exit Sub
             End If
-            ' The workbook must be passed in before ShowDialog, because ShowDialog blocks until
+            frmSendSMS.Show()
+            frmSendSMS.ExcelObj(GlobalSubs.oApp)
+        Catch ex As Exception
+            ' Disposing here makes the IsDisposed check above build a fresh form on the next
+            ' click.
+            frmSendSMS.Dispose()
+            MsgBox(ex.ToString)
+        End Try
+
+    End Sub
+
+    Private Sub btnMbDr_Click(ByVal sender As System.Object, ByVal e As Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs) Handles btnMbDr.Click, btnTbDr.Click
+        Dim frmObj As New FrmDR
+        Try
+            If GlobalSubs.oApp.ActiveWorkbook Is Nothing Then
+                MsgBox("Work book does not exit. Please check", MsgBoxStyle.Critical, "SelvaLia.com")
+                Exit Sub
+            End If
+
+            ' The workbook must be handed over before ShowDialog, because ShowDialog blocks until
             ' the form closes.
-            fmDr.ExcelObj(oApp)
-            fmDr.ShowDialog()
+            frmObj.ExcelObj(GlobalSubs.oApp)
+
+            frmObj.ShowDialog()
         Catch ex As Exception
             MsgBox(ex.ToString)
         End Try
     End Sub
 
-    Private Sub btnMbGetBalance_Click(sender As System.Object, e As Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs) Handles btnMbGetBalance.Click, btnTbGetBalance.Click
-        Dim fmLogin As New FrmLogin
-        Dim myPost As New ClsPostInfo(gstrServer, gintPort)
+    Private Sub btnMbGetBalance_Click(ByVal sender As System.Object, ByVal e As Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs) Handles btnMbGetBalance.Click, btnTbGetBalance.Click
+        Dim frmObj As New FrmLogin
+        Dim clsPostInfoObj As New ClsPostInfo(GlobalSubs.gstrServer, GlobalSubs.gintPort)
+        Dim strPostInfo As String
         Try
-            If IsUserLoggedIn = False Then
-                fmLogin.ShowDialog()
+            If Not GlobalSubs.IsUserLoggedIn Then
+                frmObj.ShowDialog()
             End If
 
-            ' The menu items are enabled here as well, so a login started from this button updates
-            ' the ribbon. If the user is still not logged in, nothing is posted.
-            If IsUserLoggedIn = True Then
-                btnMbSendSms.Enabled = True
-                btnMbDr.Enabled = True
-                btnMbModeSubmit.Enabled = True
-                btnMbGetBalance.Enabled = True
-                btnMbLogin.Enabled = False
-                btnMbLogout.Enabled = True
+            ' A successful login here also enables the menu actions, matching the state after the
+            ' menu login.
+            If GlobalSubs.IsUserLoggedIn Then
+
+                Me.btnMbSendSms.Enabled = True
+
+                Me.btnMbDr.Enabled = True
+                Me.btnMbModeSubmit.Enabled = True
+                Me.btnMbGetBalance.Enabled = True
+
+                Me.btnMbLogin.Enabled = False
+                Me.btnMbLogout.Enabled = True
+
             Else
                 Exit Sub
             End If
 
-            Dim content As String
-            Dim vars As String
+            strPostInfo = "user=" & Trim(GlobalSubs.gstrSMSUserName)
+            ' The password is URL-encoded so characters like & or = cannot split the form body;
+            ' for example, password "p&q" becomes passwd=p%26q.
+            strPostInfo = strPostInfo & "&passwd=" & System.Web.HttpUtility.UrlEncode(Trim(GlobalSubs.gstrSMSPasswd))
 
-            vars = "user=" & Trim(gstrSMSUserName)
-            vars = vars & "&passwd=" & System.Web.HttpUtility.UrlEncode(Trim(gstrSMSPasswd))
+            Dim strRes As String
+            strRes = clsPostInfoObj.PostInfo("SMS_Excel_1/Get_Balance.asp", strPostInfo)
 
-            content = myPost.PostInfo("SMS_Excel_1/Get_Balance.asp", vars)
-
-            If Not Mid(content, 1, Len("<SELVALIA>")) = "<SELVALIA>" And Not Right(content, Len("</SELVALIA>")) = "</SELVALIA>" Then
+            ' A reply without the wrapper tags is treated as an error. Otherwise both tags are
+            ' stripped and the rest is shown as the balance; for example, "<SELVALIA>150</SELVALIA>"
+            ' shows as "150".
+            If Mid(strRes, 1, Len("<SELVALIA>")) <> "<SELVALIA>" And Right(strRes, Len("</SELVALIA>")) <> "</SELVALIA>" Then
                 MsgBox("Error occured while retrieving SMS balance credits", MsgBoxStyle.Critical, "SelvaLia.com")
                 Exit Sub
             End If
-            ' Replace removes every occurrence of the markers, so "<SELVALIA>250</SELVALIA>" becomes
-            ' "250".
-            content = Replace(content, "<SELVALIA>", "")
-            content = Replace(content, "</SELVALIA>", "")
-
-            MsgBox("Your credit balance is " & content, MsgBoxStyle.Information, "SelvaLia.com")
-
+            strRes = Replace(strRes, "<SELVALIA>", "")
+            strRes = Replace(strRes, "</SELVALIA>", "")
+            MsgBox("Your credit balance is " & strRes, MsgBoxStyle.Information, "SelvaLia.com")
         Catch ex As Exception
             MsgBox(ex.ToString)
         End Try
 
     End Sub
 
-    Private Sub btnMbModeSubmit_Click(sender As System.Object, e As Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs) Handles btnMbModeSubmit.Click, btnTbModeSubmit.Click
-        Dim myPost As New ClsPostInfo(gstrServer, gintPort)
+    Private Sub btnMbModeSubmit_Click(ByVal sender As System.Object, ByVal e As Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs) Handles btnMbModeSubmit.Click, btnTbModeSubmit.Click
+        Dim clsPostInfoObj As New ClsPostInfo(GlobalSubs.gstrServer, GlobalSubs.gintPort)
+        Dim strPostInfo As String
         Try
-            Dim content As String
-            content = myPost.PostInfo("SMS_Excel_1/Get_Modes.asp", "")
-
-            If Not Mid(content, 1, Len("<SELVALIA>")) = "<SELVALIA>" And Not Right(content, Len("</SELVALIA>")) = "</SELVALIA>" Then
+            strPostInfo = ""
+            Dim strRes As String
+            strRes = clsPostInfoObj.PostInfo("SMS_Excel_1/Get_Modes.asp", strPostInfo)
+            ' Modes are fetched with an empty body and no login check, using the same tag-wrapped
+            ' reply format as the balance request.
+            If Mid(strRes, 1, Len("<SELVALIA>")) <> "<SELVALIA>" And Right(strRes, Len("</SELVALIA>")) <> "</SELVALIA>" Then
                 MsgBox("Error occured while retrieving mode of submissions", MsgBoxStyle.Critical, "SelvaLia.com")
                 Exit Sub
             End If
-            content = Replace(content, "<SELVALIA>", "")
-            content = Replace(content, "</SELVALIA>", "")
-
-            ' SaveSetting writes to the current user's registry under the SelvaLiaExcel\STARTUP
-            ' key, so the modes persist between sessions.
-            SaveSetting("SelvaLiaExcel", "STARTUP", "MODES", content)
+            strRes = Replace(strRes, "<SELVALIA>", "")
+            strRes = Replace(strRes, "</SELVALIA>", "")
+            ' The stripped reply is saved in the user's VB settings under
+            ' SelvaLiaExcel/STARTUP/MODES, replacing any earlier download.
+            SaveSetting("SelvaLiaExcel", "STARTUP", "MODES", strRes)
             MsgBox("Mode of submissions has been downloaded", MsgBoxStyle.Information, "SelvaLia.com")
         Catch ex As Exception
             MsgBox(ex.ToString)
         End Try
     End Sub
 
-    Private Sub btnMbProxySet_Click(sender As System.Object, e As Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs) Handles btnMbProxySet.Click, btnTbProxySet.Click
-        Dim fmProxySettings As New FrmProxySettings
+    Private Sub btnMbLang_Click(ByVal sender As System.Object, ByVal e As Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs) Handles btnMbLang.Click, btnTbLangSet.Click
+        Dim frmObj As New FrmLang
         Try
-
-            ' Show is modeless, so this handler returns at once and the form stays open
-            ' independently.
-            fmProxySettings.Show()
-
+            frmObj.Show()
         Catch ex As Exception
             MsgBox(ex.ToString)
         End Try
     End Sub
 
-    Private Sub btnMbIDemo_Click(sender As System.Object, e As Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs) Handles btnMbIDemo.Click
-        Dim sCommand As String
-        sCommand = "explorer http://www.sms-gateway.example/Excel_Demos/excel-demo.swf"
-        ' Passing the URL to explorer opens it in the system's default handler for that address.
-        Shell(sCommand, AppWinStyle.NormalFocus)
+    Private Sub btnMbProxySet_Click(ByVal sender As System.Object, ByVal e As Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs) Handles btnMbProxySet.Click, btnTbProxySet.Click
+        Dim frmObj As New FrmProxySettings
+        Try
+            frmObj.Show()
+        Catch ex As Exception
+            MsgBox(ex.ToString)
+        End Try
     End Sub
 
-    Private Sub btnMbLogout_Click(sender As System.Object, e As Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs) Handles btnMbLogout.Click
+    Private Sub btnMbIDemo_Click(ByVal sender As System.Object, ByVal e As Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs) Handles btnMbIDemo.Click
+        Shell("explorer http://www.sms-gateway.example/Excel_Demos/excel-demo.swf", AppWinStyle.NormalFocus)
+    End Sub
+
+    Private Sub btnMbLogout_Click(ByVal sender As System.Object, ByVal e As Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs) Handles btnMbLogout.Click
         Try
-            gstrSMSUserName = ""
-            gstrSMSPasswd = ""
-            IsUserLoggedIn = False
-
-            btnMbLogin.Enabled = True
-            btnMbLogout.Enabled = False
-
+            ' With the name, password and flag cleared, the next balance request asks for a login
+            ' again.
+            GlobalSubs.gstrSMSUserName = ""
+            GlobalSubs.gstrSMSPasswd = ""
+            GlobalSubs.IsUserLoggedIn = False
+            Me.btnMbLogin.Enabled = True
+            Me.btnMbLogout.Enabled = False
             MsgBox("Logged out successfully")
-
         Catch ex As Exception
             MsgBox(ex.ToString)
         End Try
     End Sub
 
-    Private Sub frmschduler_Click(sender As System.Object, e As Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs) Handles frmschduler.Click
-        Dim fmscheduler As New frmScheduler
+    Private Sub frmschduler_Click(ByVal sender As System.Object, ByVal e As Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs) Handles frmschduler.Click
+        Dim frmObj As New frmScheduler
         Try
-
-            fmscheduler.Show()
-
+            frmObj.Show()
         Catch ex As Exception
             MsgBox(ex.ToString)
         End Try
