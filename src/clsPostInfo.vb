@@ -127,6 +127,7 @@ Public Class ClsPostInfo
                 If Not ex.Response Is Nothing Then
                     Dim sr As New System.IO.StreamReader(ex.Response.GetResponseStream)
                     strReturnvalue = "<ERROR>" & sr.ReadToEnd & "</ERROR>"
+                    ex.Response.Close()
                 Else
                     strReturnvalue = "<ERROR>" & ex.Message & "</ERROR>"
                 End If
@@ -136,6 +137,8 @@ Public Class ClsPostInfo
         Catch ex As Exception
             strReturnvalue = "<ERROR>" & ex.Message & "</ERROR>"
         Finally
+            ' Closing the response frees its connection for the next request to the gateway.
+            If objHttpResponse IsNot Nothing Then objHttpResponse.Close()
             objHttpRequest = Nothing
             objHttpResponse = Nothing
         End Try

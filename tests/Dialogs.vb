@@ -64,7 +64,8 @@ Public Module Dialogs
                     Dim action As Action(Of Form) = FormActions(i).Value
                     FormActions.RemoveAt(i)
                     Handled.Add(f)
-                    action(f)
+                    ' Run after this tick, so that the timer ticks again in the dialogs the action opens.
+                    f.BeginInvoke(action, f)
                     Return
                 End If
             Next

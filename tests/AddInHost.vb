@@ -1,0 +1,44 @@
+Imports DralaRix
+Imports SmsGateway
+Imports Microsoft.Office.Interop.Excel
+
+''' <summary>
+''' Starts the add-in as the host does (ThisAddIn, Startup, its ribbon, Load) against a fresh gateway
+''' stand-in on a free loopback port, with a workbook opened from the sample CSV.
+''' </summary>
+Public Module AddInHost
+    Public Gateway As GatewayServer
+    Public Ribbon As Ribbon1
+    Public App As Application
+
+    Public ReadOnly SampleCsv As String = IO.Path.Combine(TestContext.CurrentContext.TestDirectory, "..", "..", "..", "..", "stubs", "Host", "sample.csv")
+
+    Public Function Start() As Ribbon1
+        Dialogs.Reset()
+        If Gateway IsNot Nothing Then Gateway.Stop()
+        Gateway = New GatewayServer(TestContext.CurrentContext.TestDirectory)
+        Gateway.Start(0)
+        SaveSetting("SelvaLiaExcel", "STARTUP", "SERVER", "localhost:" & Gateway.Port)
+        GlobalSubs.IsUserLoggedIn = False
+        GlobalSubs.gstrSMSUserName = "" : GlobalSubs.gstrSMSPasswd = ""
+        App = New Application()
+        App.Workbooks.Open(SampleCsv)
+        Dim addIn As New ThisAddIn(App)
+        addIn.OnStartup()
+        addIn.GetRibbons()
+        Ribbon = Globals.Ribbons.Ribbon1
+        Ribbon.PerformLoad(Nothing)
+        Return Ribbon
+    End Function
+
+    ''' <summary>Logs in through the ribbon's Login button and the login form.</summary>
+    Public Sub LogIn(Optional ByVal name As String = "demo", Optional ByVal password As String = "demo123")
+        Dialogs.OnForm(Of FrmLogin)(Sub(f)
+                                        f.txtUsername.Text = name
+                                        f.txtPasswd.Text = password
+                                        f.cmdLogin.PerformClick()
+                                        If Not f.IsDisposed Then f.cmdCancel.PerformClick()
+                                    End Sub)
+        Ribbon.btnMbLogin.PerformClick()
+    End Sub
+End Module
