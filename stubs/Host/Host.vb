@@ -34,6 +34,7 @@ Public Class HostWindow
     Private ReadOnly mGrid As New DataGridView With {.Dock = DockStyle.Fill, .ReadOnly = True, .AllowUserToAddRows = False}
     Private WithEvents mRefresh As New Timer With {.Interval = 200}
     Private mSheetChanged As Boolean = True
+    Private mModalWasOpen As Boolean
 
     Public Sub New(ByVal app As Excel.Application)
         mApp = app
@@ -90,6 +91,16 @@ Public Class HostWindow
     End Sub
 
     Private Sub mRefresh_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles mRefresh.Tick
+        ' Under Mono a modal dialog that disposes itself (as the add-in's login form does) leaves the
+        ' windows it disabled disabled: once no dialog is open, they are enabled again.
+        Dim open As List(Of Form) = Application.OpenForms.Cast(Of Form)().ToList()
+        Dim modalOpen As Boolean = open.Any(Function(f) f.Modal AndAlso f.Visible)
+        If mModalWasOpen AndAlso Not modalOpen Then
+            For Each f As Form In open
+                f.Enabled = True
+            Next
+        End If
+        mModalWasOpen = modalOpen
         If Not mSheetChanged Then Return
         mSheetChanged = False
         Dim sheet As Excel.Worksheet = mApp.ActiveSheet
