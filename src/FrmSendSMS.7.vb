@@ -203,7 +203,7 @@ Partial Public Class FrmSendSMS
             myLoginFrm.ShowDialog()
         End If
 
-        If combo_display_MsgNames.Items.Count < 0 Then
+        If combo_display_MsgNames.Items.Count <= 0 Then
 
             ' Load Users Saved Templates.
 

@@ -14,6 +14,9 @@ Public Module AddInHost
     Public ReadOnly SampleCsv As String = IO.Path.Combine(TestContext.CurrentContext.TestDirectory, "..", "..", "..", "..", "stubs", "Host", "sample.csv")
 
     Public Function Start() As Ribbon1
+        For Each f As Form In System.Windows.Forms.Application.OpenForms.Cast(Of Form)().ToList()
+            f.Dispose()
+        Next
         Dialogs.Reset()
         If Gateway IsNot Nothing Then Gateway.Stop()
         Gateway = New GatewayServer(TestContext.CurrentContext.TestDirectory)
@@ -41,4 +44,20 @@ Public Module AddInHost
                                     End Sub)
         Ribbon.btnMbLogin.PerformClick()
     End Sub
+
+    ''' <summary>Opens the send form from the ribbon's Send SMS button: fresh, after a new start and a login.</summary>
+    Public Function OpenSendForm(Optional ByVal fresh As Boolean = True) As FrmSendSMS
+        If fresh Then
+            Start()
+            LogIn()
+        End If
+        Ribbon.btnTbSendSms.PerformClick()
+        Dialogs.Pump()
+        Return System.Windows.Forms.Application.OpenForms.OfType(Of FrmSendSMS)().Single()
+    End Function
+
+    ''' <summary>The pages asked for that send messages.</summary>
+    Public Function SendPages() As List(Of String)
+        Return Gateway.Pages.Where(Function(p) p.Contains("Save") AndAlso Not p.Contains("SaveUserMessage")).ToList()
+    End Function
 End Module

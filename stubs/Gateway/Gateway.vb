@@ -24,6 +24,8 @@ Public Class Message
     Public Text As String
     Public Kind As String
     Public Parts As Integer
+    ''' <summary>IsConcatSMS=1: sent as one long message.</summary>
+    Public Concatenated As Boolean
     Public Submitted As Date
     Public Title As String
     ''' <summary>When a scheduled message is due; Nothing for one sent at once.</summary>
@@ -256,7 +258,7 @@ Public Class GatewayServer
                 Next
             End If
             batch.Add(New Message With {.User = user.Name, .Mobile = numbers(i).Trim(), .Sender = form("sendername"),
-                .Text = text, .Kind = If(form("tos"), "N"), .Parts = PartsOf(text, unicode), .Submitted = Now,
+                .Text = text, .Kind = If(form("tos"), "N"), .Parts = PartsOf(text, unicode), .Concatenated = (form("IsConcatSMS") = "1"), .Submitted = Now,
                 .Title = form("schedulerName"), .ScheduledAt = scheduledAt})
         Next
         Dim cost As Integer = batch.Sum(Function(m) m.Parts)
