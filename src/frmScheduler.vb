@@ -109,7 +109,7 @@ Public Class frmScheduler
 
     Private Sub btn_save_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btn_save.Click
         Dim objPost As New ClsPostInfo(gstrServer, gintPort)
-        Dim rstr As String, tstr As String, LstrStatus As String, schID As Integer
+        Dim rstr As String, tstr As String, LstrStatus As String, schID As String
         Dim lstItem As ListViewItem, dblMinDiff As Double, tdt As DateTime
         Dim NewDateTime As DateTime
 
@@ -146,7 +146,7 @@ Public Class frmScheduler
         ' Only the last selected row's id is sent, and the row's text changes before the server
         ' replies.
         For Each lstItem In selectedItems
-            schID = CInt(lstItem.SubItems(3).Text)
+            schID = lstItem.SubItems(3).Text
             lstItem.SubItems(2).Text = CDate(combo_month.Text & "/" & combo_dd.Text & "/" & combo_year.Text & " " & combo_Times.Text).ToString("dddd dd MMM yyyy hh:mm tt")
         Next
 
@@ -266,13 +266,13 @@ Public Class frmScheduler
     End Function
     Private Sub listScheduledData_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs) Handles listScheduledData.SelectedIndexChanged
         Dim lstItem As ListViewItem, iIndex As Integer, yIndax As Integer
-        Dim strTitle As String, dt As DateTime, schID As Integer
+        Dim strTitle As String, dt As DateTime, schID As String
 
         Dim selectedItems As System.Windows.Forms.ListView.SelectedListViewItemCollection = listScheduledData.SelectedItems
         For Each lstItem In selectedItems
             strTitle = lstItem.SubItems(0).Text
             dt = lstItem.SubItems(2).Text
-            schID = CInt(lstItem.SubItems(3).Text)
+            schID = lstItem.SubItems(3).Text
 
             ' The month must be set before the day, because changing the month rebuilds the day
             ' list and resets its selection.
@@ -292,7 +292,7 @@ Public Class frmScheduler
 
     Private Sub DeleteScheduler_Click(ByVal sender As Object, ByVal e As EventArgs) Handles DeleteScheduler.Click
         Dim objPost As New ClsPostInfo(gstrServer, gintPort)
-        Dim rstr As String, tstr As String, LstrStatus As String, schID As Integer, lstrTitle As String
+        Dim rstr As String, tstr As String, LstrStatus As String, schID As String, lstrTitle As String
         Dim lstItem As ListViewItem
 
         If listScheduledData.Items.Count <= 0 Or listScheduledData.SelectedItems.Count <= 0 Then
@@ -304,7 +304,7 @@ Public Class frmScheduler
         ' Only the last selected row's title and id are kept.
         For Each lstItem In selectedItems
             lstrTitle = lstItem.SubItems(0).Text
-            schID = CInt(lstItem.SubItems(3).Text)
+            schID = lstItem.SubItems(3).Text
         Next
 
         If MsgBox("Do You Really Want To Delete Scheduler? " & vbLf & """" & lstrTitle & """", MsgBoxStyle.YesNo + MsgBoxStyle.Critical, "SelvaLia.com") = MsgBoxResult.No Then Exit Sub

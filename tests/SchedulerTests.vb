@@ -1,0 +1,80 @@
+Imports DralaRix
+Imports SmsGateway
+
+''' <summary>frmScheduler's jobs, opened from the ribbon, over schedules made through the gateway's own page.</summary>
+<TestFixture>
+Public Class SchedulerTests
+
+    Private Sub Schedule(ByVal title As String, ByVal numbers As String, ByVal minutes As Integer)
+        Dim post As New ClsPostInfo(GlobalSubs.gstrServer, "")
+        Assert.That(post.PostInfo("SMS_Excel_1/SaveSchedulerData_Excel.aspx", "mobilenumber=" & numbers & "&message=Hello&MMCellData=" &
+            "&user=demo&passwd=demo123&sendername=SHOP&tos=N&IsConcatSMS=0&schedulerName=" & title & "&ScheduledAfterMinutes=" & minutes), [Is].EqualTo("000"))
+    End Sub
+
+    ''' <summary>Two schedules of "Payday" (two numbers) and one of "Promo", then the form from the ribbon.</summary>
+    Private Function OpenScheduler() As frmScheduler
+        AddInHost.Start()
+        AddInHost.LogIn()
+        Schedule("Payday", "971501234567,971502345678", 120)
+        Schedule("Promo", "971503456789", 300)
+        AddInHost.Ribbon.frmschduler.PerformClick()
+        Dialogs.Pump()
+        Return System.Windows.Forms.Application.OpenForms.OfType(Of frmScheduler)().Single()
+    End Function
+
+    Private Function Rows(ByVal form As frmScheduler) As List(Of String)
+        Return form.listScheduledData.Items.Cast(Of ListViewItem)().Select(
+            Function(i) String.Join("|", i.SubItems.Cast(Of ListViewItem.ListViewSubItem)().Select(Function(s) s.Text))).ToList()
+    End Function
+
+    <Test>
+    Public Sub TheListShowsEachScheduledSendAsOneRow()
+        Dim form As frmScheduler = OpenScheduler()
+        Dim payday As String = Now.AddMinutes(120).ToString("dddd dd MMM yyyy hh:mm tt")
+        Dim promo As String = Now.AddMinutes(300).ToString("dddd dd MMM yyyy hh:mm tt")
+        Assert.That(Rows(form), [Is].EqualTo({"Payday|2|" & payday & "|1,2", "Promo|1|" & promo & "|3"}))
+    End Sub
+
+    <Test>
+    Public Sub SaveMovesEveryScheduleOfTheChosenRow()
+        Dim form As frmScheduler = OpenScheduler()
+        form.listScheduledData.Items(0).Selected = True
+        Dim past As Date = Now.AddDays(-1)
+        form.combo_month.SelectedIndex = past.Month - 1
+        form.combo_dd.SelectedItem = past.Day
+        form.btn_save.PerformClick()
+        Assert.That(Dialogs.LastMessage(), Does.StartWith("Please Select Date & Time Greater Than"))
+
+        Dim due As Date = Now.Date.AddDays(3).AddHours(9)
+        form.combo_year.SelectedItem = due.Year
+        form.combo_month.SelectedIndex = due.Month - 1
+        form.combo_dd.SelectedItem = due.Day
+        form.combo_Times.SelectedItem = "09:00 AM"
+        form.btn_save.PerformClick()
+        Assert.That(Dialogs.LastMessage(), Does.Contain("Success"))
+        Dim moved As List(Of Message) = AddInHost.Gateway.Messages.Where(Function(m) m.Title = "Payday").ToList()
+        Assert.That(moved.Count, [Is].EqualTo(2))
+        Assert.That(moved.All(Function(m) Math.Abs((m.ScheduledAt.Value - due).TotalMinutes) < 2), [Is].True)
+        Assert.That(AddInHost.Gateway.Messages.Single(Function(m) m.Title = "Promo").ScheduledAt.Value, [Is].LessThan(Now.AddMinutes(301)))
+    End Sub
+
+    <Test>
+    Public Sub DeleteAsksThenRemovesEveryScheduleOfTheRow()
+        Dim form As frmScheduler = OpenScheduler()
+        Dim asked As Integer = AddInHost.Gateway.Pages.Count
+        form.DeleteScheduler.PerformClick()
+        Assert.That(Dialogs.LastMessage(), [Is].EqualTo("Please Select Scheduler To Delete!!!"))
+        Assert.That(AddInHost.Gateway.Pages.Count, [Is].EqualTo(asked))
+
+        form.listScheduledData.Items(0).Selected = True
+        Dialogs.Answer("No")
+        form.DeleteScheduler.PerformClick()
+        Assert.That(AddInHost.Gateway.Messages.Count, [Is].EqualTo(3))
+
+        form.DeleteScheduler.PerformClick()
+        Assert.That(Dialogs.Messages.Any(Function(m) m.StartsWith("Do You Really Want To Delete Scheduler?")), [Is].True)
+        Assert.That(AddInHost.Gateway.Messages.Select(Function(m) m.Title), [Is].EqualTo({"Promo"}))
+        Assert.That(Rows(form).Count, [Is].EqualTo(1))
+        Assert.That(Rows(form)(0), Does.StartWith("Promo|"))
+    End Sub
+End Class
