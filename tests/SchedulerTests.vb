@@ -30,9 +30,12 @@ Public Class SchedulerTests
     <Test>
     Public Sub TheListShowsEachScheduledSendAsOneRow()
         Dim form As frmScheduler = OpenScheduler()
-        Dim payday As String = Now.AddMinutes(120).ToString("dddd dd MMM yyyy hh:mm tt")
-        Dim promo As String = Now.AddMinutes(300).ToString("dddd dd MMM yyyy hh:mm tt")
-        Assert.That(Rows(form), [Is].EqualTo({"Payday|2|" & payday & "|1,2", "Promo|1|" & promo & "|3"}))
+        Dim rowsShown As List(Of String) = Rows(form)
+        ' The form shows now plus the gateway's minutes: this minute's or, just past a minute's end, the last one's.
+        Dim at = Function(minutes As Integer) {Now.AddMinutes(minutes - 1), Now.AddMinutes(minutes)}.Select(Function(t) t.ToString("dddd dd MMM yyyy hh:mm tt"))
+        Assert.That(rowsShown.Count, [Is].EqualTo(2))
+        Assert.That(at(120).Select(Function(t) "Payday|2|" & t & "|1,2"), Has.Member(rowsShown(0)))
+        Assert.That(at(300).Select(Function(t) "Promo|1|" & t & "|3"), Has.Member(rowsShown(1)))
     End Sub
 
     <Test>
