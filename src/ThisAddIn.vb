@@ -12,7 +12,4 @@ Public Class ThisAddIn
         GetXMLUrl = strBaseUrl & "/SMS_Excel_1/Languages/"
         GetProxySettings()
     End Sub
-
-    Private Sub ThisAddIn_Shutdown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shutdown
-    End Sub
 End Class

@@ -18,7 +18,6 @@ Module Program
             ribbon.PerformLoad(New HostRibbonUI())
         Next
         Application.Run(window)
-        addIn.OnShutdown()
     End Sub
 End Module
 

@@ -243,12 +243,6 @@ Namespace Microsoft.Office.Interop.Excel
             mCountRows = countRows
         End Sub
 
-        Public ReadOnly Property Worksheet As Worksheet
-            Get
-                Return mSheet
-            End Get
-        End Property
-
         Public ReadOnly Property Row As Integer
         Public ReadOnly Property Column As Integer
         Public ReadOnly Property LastRow As Integer

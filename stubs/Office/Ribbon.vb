@@ -29,12 +29,6 @@ Namespace Microsoft.Office.Tools.Ribbon
 
     Public Class RibbonControlEventArgs
         Inherits EventArgs
-
-        Public Sub New(ByVal source As RibbonControl)
-            Control = source
-        End Sub
-
-        Public ReadOnly Property Control As RibbonControl
     End Class
 
     ''' <summary>What every tab, group and control has: a name, a label, and a Changed event for the host.</summary>
@@ -94,7 +88,7 @@ Namespace Microsoft.Office.Tools.Ribbon
 
         ''' <summary>What the host does when a person clicks the button.</summary>
         Public Sub PerformClick()
-            RaiseEvent Click(Me, New RibbonControlEventArgs(Me))
+            RaiseEvent Click(Me, New RibbonControlEventArgs())
         End Sub
     End Class
 

@@ -28,14 +28,9 @@ Namespace Microsoft.Office.Tools
         Private mRibbons As Microsoft.Office.Tools.Ribbon.IRibbonExtension()
 
         Public Event Startup As EventHandler
-        Public Event Shutdown As EventHandler
 
         Public Sub OnStartup()
             RaiseEvent Startup(Me, EventArgs.Empty)
-        End Sub
-
-        Public Sub OnShutdown()
-            RaiseEvent Shutdown(Me, EventArgs.Empty)
         End Sub
 
         Public Function GetRibbons() As Microsoft.Office.Tools.Ribbon.IRibbonExtension()
