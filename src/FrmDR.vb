@@ -39,7 +39,7 @@ Public Class FrmDR
 
             oWait.Show()
             System.Windows.Forms.Application.DoEvents()
-            strPost = "user=" & Trim(gstrSMSUserName)
+            strPost = "user=" & HttpUtility.UrlEncode(Trim(gstrSMSUserName))
             strPost = strPost & "&passwd=" & HttpUtility.UrlEncode(Trim(gstrSMSPasswd))
             strPost = strPost & "&fromDate=" & dtpFrom.Value.ToString("yyyy-MM-dd")
             strPost = strPost & "&toDate=" & dtpTo.Value.ToString("yyyy-MM-dd")

@@ -27,6 +27,7 @@ Public Class FrmLang
                 Dim sr As StreamReader = New StreamReader(getUrlResp.GetResponse().GetResponseStream())                                                 'START STREAM READER FOR READING RESPONSE
                 Dim result As String = String.Empty
                 result = sr.ReadToEnd()
+                sr.Close()                                                                                                  'CLOSING THE READER RELEASES THE RESPONSE
                 Dim jsonResult As JObject                                                                                   'READ RESPONSE AS A JSON OBJECT
                 jsonResult = JObject.Parse(result)
                 For Each langs In JArray.Parse(jsonResult.SelectToken("Languages").ToString())
@@ -62,7 +63,8 @@ Public Class FrmLang
         Catch ex As Exception
             ' With xmlDoc cleared, the next Load of this form throws in its first Try and shows
             ' the built-in captions.
-            GlobalSubs.xmlDoc = Nothing
+            GlobalSubs.xmlDoc = New System.Xml.XmlDocument
+            MsgBox("Error occured while loading the language " & GlobalSubs.selectedLanguage, MsgBoxStyle.Critical, "SelvaLia.com")
         End Try
         Me.Dispose()                                                                                                'CLOSE LANGUAGE FORM.
     End Sub

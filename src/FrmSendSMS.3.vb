@@ -134,7 +134,7 @@ Partial Public Class FrmSendSMS
                             For j = 0 To UBound(aryCells)
                                 ' Stops before substituting once the current row is past the
                                 ' end row, e.g. a range entered as 10 to 5.
-                                If StartRowNumber > EndRowNumber Then Exit While
+                                If optRowRange.Checked And EndRowNumber > 0 And StartRowNumber > EndRowNumber Then Exit While
                                 ' Replaces every occurrence of this placeholder with the cell
                                 ' value of the current row.
                                 strSMSData = Replace(strSMSData, "#" & aryCells(j) & "#", .ActiveSheet.Range(aryCells(j) & StartRowNumber).Value)
@@ -290,6 +290,7 @@ Partial Public Class FrmSendSMS
                     Dim oFrmPreviewSMS As frmPreviewSMS
                     oFrmPreviewSMS = New frmPreviewSMS()
                     oFrmPreviewSMS.ShowDialog()
+                    oFrmPreviewSMS.Dispose()
                     If ContinueFromPreview = False Then
                         aryRows = Nothing
                         msgarray = Nothing
@@ -330,10 +331,10 @@ Partial Public Class FrmSendSMS
                 End If
                 ' The template strMsg is posted, not the per-row text. Per-row values travel
                 ' only in MMCellData.
-                objStrMobNum = "mobilenumber=" & aryMobNumbersList.ToString
+                objStrMobNum = "mobilenumber=" & HttpUtility.UrlEncode(aryMobNumbersList.ToString)
                 objStrMobNum = objStrMobNum & "&message=" & HttpUtility.UrlEncode(strMsg)
                 objStrMobNum = objStrMobNum & "&MMCellData=" & HttpUtility.UrlEncode(MMCellData)
-                objStrMobNum = objStrMobNum & "&user=" & Trim(gstrSMSUserName)
+                objStrMobNum = objStrMobNum & "&user=" & HttpUtility.UrlEncode(Trim(gstrSMSUserName))
                 objStrMobNum = objStrMobNum & "&passwd=" & HttpUtility.UrlEncode(Trim(gstrSMSPasswd))
                 objStrMobNum = objStrMobNum & "&ver=1.0"
                 objStrMobNum = objStrMobNum & "&sendername=" & HttpUtility.UrlEncode(Trim(Sender_ID))
@@ -410,6 +411,7 @@ Partial Public Class FrmSendSMS
             ' Runs on every exit path. Dispose on a form that was already disposed has no
             ' further effect.
             oSendingInfo.Dispose()
+            Cursor = Cursors.Default
         End Try
         Return blnSending
     End Function

@@ -159,7 +159,7 @@ Partial Public Class FrmSendSMS
                             ' This reuses i as the loop counter. On exit it equals the placeholder
                             ' count, so it stays above zero for later rows.
                             For i = 0 To UBound(arrMsg)
-                                If intStart > intEnd Then Exit While
+                                If optRowRange.Checked And intEnd > 0 And intStart > intEnd Then Exit While
                                 ' A column name plus the row number makes the cell address, e.g.
                                 ' "B" & 5 gives "B5". Every occurrence is replaced, and the match
                                 ' is case-sensitive.
@@ -262,6 +262,7 @@ Partial Public Class FrmSendSMS
                     GlobalSubs.ContinueFromPreview = False
                     Dim frmPreview As New frmPreviewSMS
                     frmPreview.ShowDialog()
+                    frmPreview.Dispose()
                     ' If the preview is closed without confirming, the buffers are cleared and
                     ' nothing is posted.
                     If GlobalSubs.ContinueFromPreview = False Then
@@ -303,7 +304,7 @@ Partial Public Class FrmSendSMS
                 ' Numbers are sent comma-separated. Only numeric cells are ever appended here. The
                 ' message field carries the hex-encoded template, and the per-row values travel in
                 ' MMCellData.
-                submitData = "" & "mobilenumber=" & MMCellData
+                submitData = "" & "mobilenumber=" & HttpUtility.UrlEncode(MMCellData)
                 submitData = submitData & "&message=" & HttpUtility.UrlEncode(conStringToHex(strMsg))
                 submitData = submitData & "&MMCellData=" & HttpUtility.UrlEncode(unicodemessage)
                 submitData = submitData & "&user=" & HttpUtility.UrlEncode(Trim(GlobalSubs.gstrSMSUserName))
@@ -365,6 +366,7 @@ Partial Public Class FrmSendSMS
                 SendUnicodeSMS = True
             Else
                 ' When no numeric number was found, nothing is posted.
+                messages = "0 SMS Messages Sent"
                 SendUnicodeSMS = True
             End If
 
@@ -381,6 +383,7 @@ Partial Public Class FrmSendSMS
             ' This runs on every exit, including the early Exit Function paths, so the wait form
             ' is always disposed.
             FrmWait.Dispose()
+            Me.Cursor = Cursors.Default
         End Try
     End Function
 End Class

@@ -91,7 +91,7 @@ Partial Public Class FrmSendSMS
                         For intRowIndex = 0 To UBound(strArgsCellRange)
                             ' This check runs inside the placeholder loop, so it leaves the whole
                             ' row loop and not only this For.
-                            If lngStartRow > lngEndRow Then Exit Do
+                            If optRowRange.Checked = True And lngEndRow > 0 And lngStartRow > lngEndRow Then Exit Do
                             ' The placeholder is filled from the same column in the current row,
                             ' e.g. column B at row 5 reads B5.
                             strMsg = Replace(strMsg, "#" & strArgsCellRange(intRowIndex) & "#", .ActiveSheet.Range(strArgsCellRange(intRowIndex) & lngStartRow).Value)
@@ -136,6 +136,8 @@ Partial Public Class FrmSendSMS
                                     If strMobileNumbers = "" Then
                                         MsgBox("Invalid mobile number in column of " & strMMCellData & lngStartRow, MsgBoxStyle.Critical, "SelvaLia.com")
                                     End If
+                                    ' Back to the last row with a number, which the sent count below uses.
+                                    lngStartRow = lngStartRow - 1
                                     Exit Do
                                 End If
                             Else
@@ -169,7 +171,8 @@ Partial Public Class FrmSendSMS
                     If optRowRange.Checked = True Then
                         ' The row range is inclusive. The loop stops with lngStartRow equal to the
                         ' end row, and the sent count depends on that.
-                        If lngStartRow >= lngEndRow Then Exit Do
+                        ' An end row of 0 goes on to the first non-numeric mobile cell.
+                        If lngEndRow > 0 And lngStartRow >= lngEndRow Then Exit Do
                         lngStartRow = lngStartRow + 1
                     End If
                     If optRows.Checked = True Then
@@ -190,12 +193,12 @@ Partial Public Class FrmSendSMS
                 End If
             End If
             If strMobileNumbers <> "" Then
-                strMMHTTPPacket = "mobilenumber=" & strMobileNumbers
+                strMMHTTPPacket = "mobilenumber=" & HttpUtility.UrlEncode(strMobileNumbers)
                 ' The template is sent with its placeholders still in place; the per-row values
                 ' travel separately in MMCellData.
                 strMMHTTPPacket = strMMHTTPPacket & "&message=" & HttpUtility.UrlEncode(conStringToHex(strSMSMessage))
                 strMMHTTPPacket = strMMHTTPPacket & "&MMCellData=" & HttpUtility.UrlEncode(conStringToHex(strExcelHTTPPacket))
-                strMMHTTPPacket = strMMHTTPPacket & "&user=" & Trim(gstrSMSUserName)
+                strMMHTTPPacket = strMMHTTPPacket & "&user=" & HttpUtility.UrlEncode(Trim(gstrSMSUserName))
                 strMMHTTPPacket = strMMHTTPPacket & "&passwd=" & HttpUtility.UrlEncode(Trim(gstrSMSPasswd))
                 strMMHTTPPacket = strMMHTTPPacket & "&ver=1.2"
                 strResBody = postInfo.PostInfo("SMS_Excel_1/SaveExcelData.asp", strMMHTTPPacket)

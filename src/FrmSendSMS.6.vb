@@ -391,7 +391,7 @@ Partial Public Class FrmSendSMS
         Dim PostData As String
 
         PostData = "getMsg=Yes"
-        PostData = PostData & "&user=" & Trim(gstrSMSUserName)
+        PostData = PostData & "&user=" & System.Web.HttpUtility.UrlEncode(Trim(gstrSMSUserName))
         PostData = PostData & "&passwd=" & System.Web.HttpUtility.UrlEncode(Trim(gstrSMSPasswd))
         PostData = PostData & "&ver=1.3"
 
@@ -413,26 +413,30 @@ Partial Public Class FrmSendSMS
                 ' The 10 skips the "|msg_name|" marker itself.
                 msg_Text_Template(msg_cnt) = Mid(strMsgString(msg_cnt), InStr(1, strMsgString(msg_cnt), "|msg_name|") + 10, Len(strMsgString(msg_cnt)))
             Next
-            SenderID_DATA = Split(strResponse, "|SenderIDs_Data|")
-            ' The text after the final "|sid|" marker is dropped by the UBound - 1 bound.
-            SenderID_ARR = Split(SenderID_DATA(1), "|sid|")
-            For index = 0 To UBound(SenderID_ARR) - 1
-                Combo_SenderID.Items.Add(Replace(SenderID_ARR(index), "|sid|", ""))
-            Next
-            ' After the loop, index equals the number of sender IDs, so the first one is
-            ' preselected only when there is exactly one.
-            If index = 1 Then
-                Combo_SenderID.SelectedIndex = 0
-            End If
-            If index >= 1 Then
-                Combo_SenderID.Visible = True
-                SenderidFrame.Visible = True
+            If InStr(1, strResponse, "|SenderIDs_Data|") Then
+                SenderID_DATA = Split(strResponse, "|SenderIDs_Data|")
+                ' The text after the final "|sid|" marker is dropped by the UBound - 1 bound.
+                SenderID_ARR = Split(SenderID_DATA(1), "|sid|")
+                For index = 0 To UBound(SenderID_ARR) - 1
+                    Combo_SenderID.Items.Add(Replace(SenderID_ARR(index), "|sid|", ""))
+                Next
+                ' After the loop, index equals the number of sender IDs, so the first one is
+                ' preselected only when there is exactly one.
+                If index = 1 Then
+                    Combo_SenderID.SelectedIndex = 0
+                End If
+                If index >= 1 Then
+                    Combo_SenderID.Visible = True
+                    SenderidFrame.Visible = True
+                End If
             End If
         End If
         If InStr(1, strResponse, "|SenderIDs_Data|") Then
 
             SenderID_DATA = Split(strResponse, "|SenderIDs_Data|")
             SenderID_ARR = Split(SenderID_DATA(1), "|sid|")
+            ' Filled afresh, so the ids listed with the templates above are not added twice.
+            Combo_SenderID.Items.Clear()
             For index = 0 To UBound(SenderID_ARR) - 1
                 Combo_SenderID.Items.Add(Replace(SenderID_ARR(index), "|sid|", ""))
             Next
@@ -475,6 +479,7 @@ Partial Public Class FrmSendSMS
                     strResult = strResponse
 
             End Select
+            If InStr(1, strResponse, "|msg_text|") = 0 Then MsgBox(strResult, MsgBoxStyle.Information, "SelvaLia.com")
         End If
 
         ' Template controls are hidden whatever the response was.
@@ -526,8 +531,8 @@ Partial Public Class FrmSendSMS
 
         If Not oApp Is Nothing Then
 
-            ' Example: a used range on rows 3 to 10 gives 8 + 3 = 11.
-            txtEndRow.Text = oApp.ActiveSheet.UsedRange.Rows.Count + oApp.ActiveSheet.UsedRange.Row
+            ' Example: a used range on rows 3 to 10 gives 8 + 3 - 1 = 10.
+            txtEndRow.Text = oApp.ActiveSheet.UsedRange.Rows.Count + oApp.ActiveSheet.UsedRange.Row - 1
 
         End If
     End Sub

@@ -98,9 +98,9 @@ Partial Public Class FrmSendSMS
     Public Function IsLeapYear(ByVal intYear As Integer) As Boolean
 
 
-        ' IsDate succeeds only when 29 February exists in that year, so 2024 gives True and 2023
-        ' gives False.
-        IsLeapYear = IsDate("2/29/" & intYear)  'Function will return True (leap year) or False (not leap year).
+        ' True only when 29 February exists in that year, so 2024 gives True and 2023 gives
+        ' False.
+        IsLeapYear = Date.IsLeapYear(intYear)  'Function will return True (leap year) or False (not leap year).
 
     End Function
 
@@ -129,7 +129,7 @@ Partial Public Class FrmSendSMS
         '   Has a date been selected?
         '-------------------------------------------------------
 
-        If (combo_year.Text <> "") And (combo_month.Text <> "") And (combo_dd.SelectedIndex = DatePart(DateInterval.Day, Now, FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1)) Then
+        If (combo_year.Text <> "") And (combo_month.Text <> "") And (combo_dd.SelectedIndex = DatePart(DateInterval.Day, Now, FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1) - 1) Then
 
             'Yes, select the first time after the current time.
 
@@ -138,7 +138,7 @@ Partial Public Class FrmSendSMS
                 ' CDate of a bare time string has no date part, so only times of day are compared.
                 ' Because of Exit For, the first slot in list order that is later than now gets
                 ' selected, and the selection is left unchanged when no slot is later.
-                If CDate(combo_Times.Items(intTime)) > CDate(Format(Now, "hh:mm AM/PM")) Then
+                If CDate(combo_Times.Items(intTime)) > CDate(Format(Now, "hh:mm tt")) Then
 
                     combo_Times.SelectedIndex = intTime
 
@@ -248,7 +248,7 @@ Partial Public Class FrmSendSMS
             ' form fields.
             nm1 = "MsgName=" & Web.HttpUtility.UrlEncode(combo_display_MsgNames.Text)
             nm1 = nm1 & "&delete=Y"
-            nm1 = nm1 & "&user=" & Trim(gstrSMSUserName)
+            nm1 = nm1 & "&user=" & Web.HttpUtility.UrlEncode(Trim(gstrSMSUserName))
             nm1 = nm1 & "&passwd=" & Web.HttpUtility.UrlEncode(Trim(gstrSMSPasswd))
             nm1 = nm1 & "&ver=1.0"
 
@@ -276,7 +276,7 @@ Partial Public Class FrmSendSMS
                 combo_display_MsgNames.Items.Remove(combo_display_MsgNames.SelectedItem)
 
             End If
-            MsgBox(result, MsgBoxStyle.Information, "SelvaLia.com")
+            MsgBox(txt3, MsgBoxStyle.Information, "SelvaLia.com")
         End If
 
     End Sub
@@ -314,7 +314,7 @@ Partial Public Class FrmSendSMS
             End If
             nm1 = "SaveMsg=" & Web.HttpUtility.UrlEncode(text1)
             nm1 = nm1 & "&MsgName=" & Web.HttpUtility.UrlEncode(txt_MsgName.Text)
-            nm1 = nm1 & "&user=" & Trim(gstrSMSUserName)
+            nm1 = nm1 & "&user=" & Web.HttpUtility.UrlEncode(Trim(gstrSMSUserName))
             nm1 = nm1 & "&passwd=" & Web.HttpUtility.UrlEncode(Trim(gstrSMSPasswd))
             nm1 = nm1 & "&ver=1.0"
 
@@ -339,16 +339,18 @@ Partial Public Class FrmSendSMS
                     txt3 = result
             End Select
 
-            MsgBox(result, MsgBoxStyle.Information, "SelvaLia.com")
+            MsgBox(txt3, MsgBoxStyle.Information, "SelvaLia.com")
             txt_MsgName.Visible = False
 
             ' Grows the array so the new text lands at the index the new combo item is about to
             ' get. With 3 names listed, the upper bound becomes 3, the text goes to slot 3, and
-            ' the name is added as item 3.
-            ReDim Preserve msg_Text_Template(combo_display_MsgNames.Items.Count)
-            msg_Text_Template(combo_display_MsgNames.Items.Count) = text1
+            ' the name is added as item 3. Only a template the gateway saved is listed.
+            If InStr(1, result, "Success") <> 0 Then
+                ReDim Preserve msg_Text_Template(combo_display_MsgNames.Items.Count)
+                msg_Text_Template(combo_display_MsgNames.Items.Count) = text1
 
-            combo_display_MsgNames.Items.Add(txt_MsgName.Text)
+                combo_display_MsgNames.Items.Add(txt_MsgName.Text)
+            End If
 
         End If
 
@@ -373,9 +375,9 @@ Partial Public Class FrmSendSMS
 
         If Not oApp Is Nothing Then
 
-            ' End row is the used-range row count plus its first row. A range starting at row 3
-            ' with 10 rows gives 13.
-            txtEndRow.Text = oApp.ActiveSheet.UsedRange.Rows.Count + oApp.ActiveSheet.UsedRange.Row ' This is to set All Rows in String.
+            ' End row is the used range's last row: its row count plus its first row, less one. A
+            ' range starting at row 3 with 10 rows gives 12.
+            txtEndRow.Text = oApp.ActiveSheet.UsedRange.Rows.Count + oApp.ActiveSheet.UsedRange.Row - 1 ' This is to set All Rows in String.
 
         End If
 

@@ -6,6 +6,7 @@ Partial Public Class FrmSendSMS
 
         Dim strHTTPServerURL, strPostData, strCost As String
         Dim lstartRow, lEndRow As Long
+        Dim RowsCnt As Long = 1
         Dim Row_Id, intStartChar, intEndChar As Integer
         Dim strBuilder2 As New System.Text.StringBuilder("")
         Dim arrBuilder2() As String = Nothing
@@ -99,7 +100,7 @@ Partial Public Class FrmSendSMS
                         str = strMsg1
                         If (n > 0) Then    'variables are there
                             For intvariablecount = 0 To UBound(arrBuilder2)
-                                If lstartRow > lEndRow Then Exit Do
+                                If optRowRange.Checked And lEndRow > 0 And lstartRow > lEndRow Then Exit Do
                                 str = Replace(str, "#" & arrBuilder2(intvariablecount) & "#", .ActiveSheet.Range(arrBuilder2(intvariablecount) & lstartRow).Value)
                                 If IsUnicode_Cnt(str) > 5 And initbreak = True Then
                                 End If
@@ -137,10 +138,17 @@ Partial Public Class FrmSendSMS
                             intContentLength = GetMessageLength(str, result)
                         Else : intContentLength = str.Length
                         End If
+                        If intContentLength > 160 Then GSM = True
                     End If
                     If optRowRange.Checked = True Then
                         If (lstartRow >= lEndRow) Then Exit Do
                         lstartRow = lstartRow + 1
+                    End If
+                    If optRows.Checked Then
+                        'index 0 was the first row, so the list goes on from index 1
+                        If RowsCnt > UBound(arrVariables) Then Exit Do
+                        lstartRow = arrVariables(RowsCnt)
+                        RowsCnt = RowsCnt + 1
                     End If
 
                 Loop
@@ -175,10 +183,10 @@ Partial Public Class FrmSendSMS
                 End If
                 strHTTPServerURL = "SMS_Excel_1/CalculateSms.aspx"
 
-                strPostData = "mobilenumber=" + strBuilder2.ToString
+                strPostData = "mobilenumber=" + System.Web.HttpUtility.UrlEncode(strBuilder2.ToString)
                 strPostData = strPostData & "&message=" & System.Web.HttpUtility.UrlEncode(strMsg1)
                 strPostData = strPostData & "&MMCellData=" & System.Web.HttpUtility.UrlEncode(strcontent)
-                strPostData = strPostData & "&user=" & Trim(gstrSMSUserName)
+                strPostData = strPostData & "&user=" & System.Web.HttpUtility.UrlEncode(Trim(gstrSMSUserName))
                 strPostData = strPostData & "&passwd=" & System.Web.HttpUtility.UrlEncode(Trim(gstrSMSPasswd))
                 strPostData = strPostData & "&ver=1.0"
                 strPostData = strPostData & "&sendername=" & System.Web.HttpUtility.UrlEncode(Trim(SerName))

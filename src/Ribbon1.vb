@@ -40,6 +40,8 @@ Partial Public Class Ribbon1
         Catch ex As Exception
             frmObj.Dispose()
             MsgBox(ex.ToString)
+        Finally
+            frmObj.Dispose()
         End Try
     End Sub
 
@@ -81,11 +83,11 @@ Partial Public Class Ribbon1
             frmSendSMS.BringToFront()
             Exit Sub
         End If
-        ' The login dialog is offered when logged out, and the workbook check below runs whatever
-        ' its outcome.
+        ' The login dialog is offered when logged out, and the form opens only once logged in.
         If Not GlobalSubs.IsUserLoggedIn Then
             Dim frmLoginObj As New FrmLogin
             frmLoginObj.ShowDialog()
+            If Not GlobalSubs.IsUserLoggedIn Then Exit Sub
         End If
         Try
             If GlobalSubs.oApp.ActiveWorkbook Is Nothing Then
@@ -118,6 +120,8 @@ Partial Public Class Ribbon1
             frmObj.ShowDialog()
         Catch ex As Exception
             MsgBox(ex.ToString)
+        Finally
+            frmObj.Dispose()
         End Try
     End Sub
 
@@ -147,7 +151,7 @@ Partial Public Class Ribbon1
                 Exit Sub
             End If
 
-            strPostInfo = "user=" & Trim(GlobalSubs.gstrSMSUserName)
+            strPostInfo = "user=" & System.Web.HttpUtility.UrlEncode(Trim(GlobalSubs.gstrSMSUserName))
             ' The password is URL-encoded so characters like & or = cannot split the form body;
             ' for example, password "p&q" becomes passwd=p%26q.
             strPostInfo = strPostInfo & "&passwd=" & System.Web.HttpUtility.UrlEncode(Trim(GlobalSubs.gstrSMSPasswd))

@@ -10,6 +10,7 @@ Public Class ClsPostInfo
 
     Private strPostInfo As String = ""
     Private posturl As String = ""
+    Private requesturl As String = ""
     Private strReturnvalue As String = ""
     Private IsThreadKilled As Boolean = False
 
@@ -24,7 +25,7 @@ Public Class ClsPostInfo
             End If
 
             If Not String.IsNullOrEmpty(httpport) Then
-                posturl = posturl
+                If Val(httpport) > 0 Then posturl = posturl & ":" & httpport
             End If
             posturl = posturl + "/"
         End If
@@ -45,9 +46,11 @@ Public Class ClsPostInfo
     End Sub
 
     Public Function PostInfo(ByVal strUrl As String, ByVal strPostData As String) As String
-        ' strUrl is appended as is to the base.
-        posturl = posturl + strUrl
+        ' strUrl is appended as is to the base, which stays as it is for the next call.
+        requesturl = posturl + strUrl
         Me.strPostInfo = strPostData
+        IsThreadKilled = False
+        strReturnvalue = ""
         Dim td As New Thread(New ThreadStart(AddressOf postdata))
         td.Start()
         ' The caller blocks here, checking every 200 ms. strReturnvalue is read only once the
@@ -71,7 +74,7 @@ Public Class ClsPostInfo
         Dim objHttpRequest As HttpWebRequest = Nothing
         Dim objHttpResponse As HttpWebResponse = Nothing
         Try
-            objHttpRequest = CType(WebRequest.Create(posturl), HttpWebRequest)
+            objHttpRequest = CType(WebRequest.Create(requesturl), HttpWebRequest)
             objHttpRequest.ProtocolVersion = New System.Version(1, 1)
             objHttpRequest.ContentType = "application/x-www-form-urlencoded"
             ' ContentLength counts UTF-8 bytes, not characters, so "é" counts as 2.

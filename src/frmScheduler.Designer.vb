@@ -44,6 +44,7 @@ Partial Class frmScheduler
         Me.listScheduledData.Columns.AddRange(New System.Windows.Forms.ColumnHeader() {Me.ColumnHeader1, Me.ColumnHeader2, Me.ColumnHeader3})
         Me.listScheduledData.FullRowSelect = True
         Me.listScheduledData.GridLines = True
+        Me.listScheduledData.MultiSelect = False
         Me.listScheduledData.Location = New System.Drawing.Point(3, 3)
         Me.listScheduledData.Name = "listScheduledData"
         Me.listScheduledData.Size = New System.Drawing.Size(515, 268)

@@ -72,13 +72,13 @@ Public Class frmScheduler
         If combo_dd.Items.Count > 0 Then combo_dd.Items.Clear()
 
         Dim dateMax As Integer = 28
-        ' February has 29 days in a leap year and 28 otherwise; other months have 31 if that date
-        ' parses, else 30.
+        ' February has 29 days in a leap year and 28 otherwise; other months have 31 if the month
+        ' has that many days, else 30.
         If IsLeapYear(intYear) And (intMonth = 2) Then
             dateMax = 29
         ElseIf intMonth <> 2 Then
             dateMax = 30
-            If IsDate(intMonth & "/31/" & intYear) Then dateMax = 31
+            If Date.DaysInMonth(intYear, intMonth) = 31 Then dateMax = 31
         End If
         For intD As Integer = 1 To dateMax
             combo_dd.Items.Add(intD)
@@ -94,7 +94,7 @@ Public Class frmScheduler
     ''' A year is leap when February 29 of it is a valid date.
     ''' </summary>
     Public Function IsLeapYear(ByVal intYear As Integer) As Boolean
-        Return IsDate("2/29/" & intYear)
+        Return Date.IsLeapYear(intYear)
     End Function
     Private Sub combo_year_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles combo_year.SelectedIndexChanged
         If combo_year.Text <> "" And combo_month.Text <> "" And combo_month.Text <> "combo_month" Then
@@ -112,6 +112,11 @@ Public Class frmScheduler
         Dim rstr As String, tstr As String, LstrStatus As String, schID As String
         Dim lstItem As ListViewItem, dblMinDiff As Double, tdt As DateTime
         Dim NewDateTime As DateTime
+
+        If listScheduledData.Items.Count <= 0 Or listScheduledData.SelectedItems.Count <= 0 Then
+            MsgBox("Please Select Scheduler To Edit!!!", MsgBoxStyle.Information, "SelvaLia.com")
+            Exit Sub
+        End If
 
         ' Any clock set before 2012 is rejected before the date check.
         If Year(Now()) < 2012 Then
@@ -143,16 +148,15 @@ Public Class frmScheduler
         End If
 
         Dim selectedItems As System.Windows.Forms.ListView.SelectedListViewItemCollection = listScheduledData.SelectedItems
-        ' Only the last selected row's id is sent, and the row's text changes before the server
-        ' replies.
+        ' Only the last selected row's id is sent, and the row's text changes once the server
+        ' replies with success.
         For Each lstItem In selectedItems
             schID = lstItem.SubItems(3).Text
-            lstItem.SubItems(2).Text = CDate(combo_month.Text & "/" & combo_dd.Text & "/" & combo_year.Text & " " & combo_Times.Text).ToString("dddd dd MMM yyyy hh:mm tt")
         Next
 
         tstr = "schIDs=" & schID
         tstr = tstr & "&newDateTimeMin=" & dblMinDiff
-        tstr = tstr & "&user=" & Trim(gstrSMSUserName)
+        tstr = tstr & "&user=" & Web.HttpUtility.UrlEncode(Trim(gstrSMSUserName))
         tstr = tstr & "&passwd=" & Web.HttpUtility.UrlEncode(Trim(gstrSMSPasswd))
         tstr = tstr & "&ver=1.0"
         rstr = objPost.PostInfo("SMS_Excel_1/EditDeleteScheduler.asp", tstr)
@@ -171,7 +175,12 @@ Public Class frmScheduler
             Case Else
                 LstrStatus = rstr
         End Select
-        MsgBox(rstr, MsgBoxStyle.Information, "SelvaLia.com")
+        MsgBox(LstrStatus, MsgBoxStyle.Information, "SelvaLia.com")
+        If InStr(1, rstr, "Success") <> 0 Then
+            For Each lstItem In selectedItems
+                lstItem.SubItems(2).Text = CDate(combo_month.Text & "/" & combo_dd.Text & "/" & combo_year.Text & " " & combo_Times.Text).ToString("dddd dd MMM yyyy hh:mm tt")
+            Next
+        End If
 
     End Sub
 
@@ -190,7 +199,7 @@ Public Class frmScheduler
         Dim tempNumSms As Integer = Nothing, strNumbers As String = Nothing, intCountSchedules As Integer = Nothing, strtemp As String = Nothing, intt = Nothing
 
         tstr = "getScheduledSMS=Y"
-        tstr = tstr & "&user=" & Trim(gstrSMSUserName)
+        tstr = tstr & "&user=" & Web.HttpUtility.UrlEncode(Trim(gstrSMSUserName))
         tstr = tstr & "&passwd=" & Web.HttpUtility.UrlEncode(Trim(gstrSMSPasswd))
         tstr = tstr & "&ver=1.0"
         rstr = objPost.PostInfo("SMS_Excel_1/getScheduledData_Excel.asp", tstr)
@@ -260,6 +269,7 @@ Public Class frmScheduler
                 .SubItems.Add(strNumbers)
             End With
         Else
+            If LstrStatus <> "" Then MsgBox(LstrStatus, MsgBoxStyle.Information, "SelvaLia.com")
             btn_save.Enabled = False
             DeleteScheduler.Enabled = False
         End If
@@ -274,6 +284,7 @@ Public Class frmScheduler
             dt = lstItem.SubItems(2).Text
             schID = lstItem.SubItems(3).Text
 
+            combo_year.SelectedItem = Year(dt)
             ' The month must be set before the day, because changing the month rebuilds the day
             ' list and resets its selection.
             combo_month.SelectedIndex = Month(dt) - 1
@@ -311,7 +322,7 @@ Public Class frmScheduler
 
         ' Same endpoint as the edit; this request differs only by leaving out newDateTimeMin.
         tstr = "schIDs=" & schID
-        tstr = tstr & "&user=" & Trim(gstrSMSUserName)
+        tstr = tstr & "&user=" & Web.HttpUtility.UrlEncode(Trim(gstrSMSUserName))
         tstr = tstr & "&passwd=" & Web.HttpUtility.UrlEncode(Trim(gstrSMSPasswd))
         tstr = tstr & "&ver=1.0"
         rstr = objPost.PostInfo("SMS_Excel_1/EditDeleteScheduler.asp", tstr)
@@ -330,7 +341,7 @@ Public Class frmScheduler
             Case Else
                 LstrStatus = rstr
         End Select
-        MsgBox(rstr, MsgBoxStyle.Information, "SelvaLia.com")
+        MsgBox(LstrStatus, MsgBoxStyle.Information, "SelvaLia.com")
 
         ' The row is removed only when the reply contains "Success", and then only the first
         ' selected row.

@@ -56,6 +56,17 @@ Public Module AddInHost
         Return System.Windows.Forms.Application.OpenForms.OfType(Of FrmSendSMS)().Single()
     End Function
 
+    ''' <summary>Runs the action with day-first dates (en-GB), then puts the culture back.</summary>
+    Public Sub DayFirst(ByVal action As Action)
+        Dim culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-GB")
+        Try
+            action()
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
+    End Sub
+
     ''' <summary>The pages asked for that send messages.</summary>
     Public Function SendPages() As List(Of String)
         Return Gateway.Pages.Where(Function(p) p.Contains("Save") AndAlso Not p.Contains("SaveUserMessage")).ToList()

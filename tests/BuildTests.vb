@@ -1,5 +1,4 @@
 Imports DralaRix
-Imports Microsoft.Office.Interop.Excel
 
 ''' <summary>The add-in's parts as the build joins them: the ribbon, the send form, the proxy form.</summary>
 <TestFixture>
@@ -34,14 +33,7 @@ Public Class BuildTests
 
     <Test>
     Public Sub SendFormOpensFromTheRibbonWithItsListsAndPicture()
-        Dim app As New Application()
-        app.Workbooks.Add()
-        GlobalSubs.oApp = app
-        Dim ribbon As New Ribbon1()
-        ribbon.PerformLoad(Nothing)
-        ribbon.btnMbSendSms.PerformClick()
-        Dialogs.Pump()
-        Dim form As FrmSendSMS = Global.DralaRix.My.MyProject.Forms.FrmSendSMS
+        Dim form As FrmSendSMS = AddInHost.OpenSendForm()
         Try
             Assert.That(form.Visible, [Is].True)
             Assert.That(form.lstExcelCells.Items.Count, [Is].EqualTo(256))

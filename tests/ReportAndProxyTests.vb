@@ -30,11 +30,14 @@ Public Class ReportAndProxyTests
         Assert.That(AddInHost.Gateway.Messages.Count, [Is].EqualTo(3))
         Dim book As Workbook = AddInHost.App.ActiveWorkbook
 
+        Dim shown As FrmDR = Nothing
         GetReport(Sub(f)
+                      shown = f
                       f.dtpFrom.Value = Now.AddDays(1)
                       f.cmdGetReport.PerformClick()
                   End Sub)
         Assert.That(Dialogs.LastMessage(), [Is].EqualTo("From date should not be later than To date"))
+        Assert.That(shown.IsDisposed, [Is].True)
 
         GetReport(Sub(f)
                       f.dtpFrom.Value = Now.AddDays(-30) : f.dtpTo.Value = Now.AddDays(-20)
@@ -54,6 +57,14 @@ Public Class ReportAndProxyTests
         Assert.That(row(4), Does.StartWith("971503456789|SOLNEVAN|Hi Chitra, you owe" & vbLf & "310|"))
         Assert.That(row(4), Does.Contain("|Scheduled for " & (Now.Year + 1)))
         Assert.That(sheet.UsedRange.Rows.Count, [Is].EqualTo(4))
+    End Sub
+
+    <Test>
+    Public Sub OneClientSendsEachRequestToItsOwnPageOnTheGivenPort()
+        AddInHost.Start()
+        Dim post As New ClsPostInfo("localhost", CStr(AddInHost.Gateway.Port))
+        Assert.That(post.PostInfo("SMS_Excel_1/Get_Modes.asp", ""), [Is].EqualTo("<SELVALIA>" & AddInHost.Gateway.Modes & "</SELVALIA>"))
+        Assert.That(post.PostInfo("SMS_Excel_1/Get_Balance.asp", "user=demo&passwd=demo123"), [Is].EqualTo("<SELVALIA>5000</SELVALIA>"))
     End Sub
 
     <Test>

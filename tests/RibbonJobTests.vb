@@ -46,6 +46,39 @@ Public Class RibbonJobTests
         AddInHost.LogIn("broke", "broke123")
         Assert.That(Dialogs.LastMessage(), Does.StartWith("No Balance"))
         Assert.That(GlobalSubs.IsUserLoggedIn, [Is].False)
+
+        ' Closed without a login, the login form is disposed, and Send SMS opens no form.
+        Dim closed As FrmLogin = Nothing
+        Dialogs.OnForm(Of FrmLogin)(Sub(f)
+                                        closed = f
+                                        f.Close()
+                                    End Sub)
+        ribbon.btnMbLogin.PerformClick()
+        Assert.That(closed.IsDisposed, [Is].True)
+        ribbon.btnMbSendSms.PerformClick()
+        Dialogs.Pump()
+        Assert.That(Application.OpenForms.OfType(Of FrmSendSMS)(), [Is].Empty)
+    End Sub
+
+    <Test>
+    Public Sub ANameWithAnAmpersandReachesEveryPage()
+        Dim ribbon As Ribbon1 = AddInHost.Start()
+        Dim user As New SmsGateway.User With {.Name = "pat&co", .Password = "pw", .Credits = 50}
+        user.SenderIds.Add("PAT")
+        AddInHost.Gateway.Users.Add(user.Name, user)
+        AddInHost.LogIn("pat&co", "pw")
+        ribbon.btnTbGetBalance.PerformClick()
+        Assert.That(Dialogs.LastMessage(), [Is].EqualTo("Your credit balance is 50"))
+        Dim form As FrmSendSMS = AddInHost.OpenSendForm(False)
+        Assert.That(form.Combo_SenderID.Items.Cast(Of String)(), [Is].EqualTo({"PAT"}))
+        form.cmbMobileNumbersCell.SelectedIndex = 1
+        form.txtMsg1.Text = "Hi #A#"
+        form.txtStartRow.Text = "2" : form.txtEndRow.Text = "2"
+        form.cmdSend.PerformClick()
+        Assert.That(AddInHost.Gateway.Messages.Single().User, [Is].EqualTo("pat&co"))
+        ribbon.frmschduler.PerformClick()
+        Dialogs.Pump()
+        Assert.That(Dialogs.Messages, Has.No.Member("Invalid User Name"))
     End Sub
 
     <Test>
@@ -80,18 +113,29 @@ Public Class RibbonJobTests
     <Test>
     Public Sub ChoosingALanguageRelabelsTheRibbon()
         Dim ribbon As Ribbon1 = AddInHost.Start()
-        GlobalSubs.ExcelLanguages.Clear()
-        ribbon.btnTbLangSet.PerformClick()
-        Dialogs.Pump()
-        Dim form As FrmLang = Application.OpenForms.OfType(Of FrmLang)().Single()
-        Assert.That(form.combo_lang_select.Items.Cast(Of String)(), [Is].EqualTo({"English", "Arabic"}))
-        form.combo_lang_select.SelectedItem = "Arabic"
-        form.btn_Lang_select.PerformClick()
+        Dim broken As String = IO.Path.Combine(TestContext.CurrentContext.TestDirectory, "Languages", "Broken.xml")
+        IO.File.WriteAllText(broken, "<Labels><Language>")
         Try
+            ' A language file that fails to load is reported, and the next choice still loads.
+            GlobalSubs.ExcelLanguages.Clear()
+            ribbon.btnTbLangSet.PerformClick()
+            Dialogs.Pump()
+            Dim form As FrmLang = Application.OpenForms.OfType(Of FrmLang)().Single()
+            Assert.That(form.combo_lang_select.Items.Cast(Of String)(), [Is].EqualTo({"English", "Arabic", "Broken"}))
+            form.combo_lang_select.SelectedItem = "Broken"
+            form.btn_Lang_select.PerformClick()
+            Assert.That(Dialogs.LastMessage(), [Is].EqualTo("Error occured while loading the language Broken"))
+            ribbon.btnTbLangSet.PerformClick()
+            Dialogs.Pump()
+            form = Application.OpenForms.OfType(Of FrmLang)().Single()
+            form.combo_lang_select.SelectedItem = "Arabic"
+            form.btn_Lang_select.PerformClick()
             Assert.That(ribbon.btnTbLangSet.Label, [Is].EqualTo("اللغة"))
             Assert.That(ribbon.btnMbLogout.Label, [Is].EqualTo("خروج"))
             Assert.That(ribbon.frmschduler.Label, [Is].EqualTo("الجدولة"))
         Finally
+            IO.File.Delete(broken)
+            GlobalSubs.ExcelLanguages.Clear()
             GlobalSubs.xmlDoc = New Xml.XmlDocument()
         End Try
     End Sub

@@ -41,6 +41,10 @@ Public Class SchedulerTests
     <Test>
     Public Sub SaveMovesEveryScheduleOfTheChosenRow()
         Dim form As frmScheduler = OpenScheduler()
+        Dim asked As Integer = AddInHost.Gateway.Pages.Count
+        form.btn_save.PerformClick()
+        Assert.That(Dialogs.LastMessage(), [Is].EqualTo("Please Select Scheduler To Edit!!!"))
+        Assert.That(AddInHost.Gateway.Pages.Count, [Is].EqualTo(asked))
         form.listScheduledData.Items(0).Selected = True
         Dim past As Date = Now.AddDays(-1)
         form.combo_month.SelectedIndex = past.Month - 1
@@ -69,6 +73,8 @@ Public Class SchedulerTests
         Assert.That(Dialogs.LastMessage(), [Is].EqualTo("Please Select Scheduler To Delete!!!"))
         Assert.That(AddInHost.Gateway.Pages.Count, [Is].EqualTo(asked))
 
+        ' One row at a time: choosing a row lets go of the one chosen before.
+        form.listScheduledData.Items(1).Selected = True
         form.listScheduledData.Items(0).Selected = True
         Dialogs.Answer("No")
         form.DeleteScheduler.PerformClick()
@@ -79,5 +85,48 @@ Public Class SchedulerTests
         Assert.That(AddInHost.Gateway.Messages.Select(Function(m) m.Title), [Is].EqualTo({"Promo"}))
         Assert.That(Rows(form).Count, [Is].EqualTo(1))
         Assert.That(Rows(form)(0), Does.StartWith("Promo|"))
+    End Sub
+
+    <Test>
+    Public Sub ARefusedSaveOrDeleteShowsWhyAndChangesNothing()
+        Dim form As frmScheduler = OpenScheduler()
+        Dim before As List(Of String) = Rows(form)
+        form.listScheduledData.Items(0).Selected = True
+        AddInHost.Gateway.Users("demo").Password = "changed"
+        form.combo_year.SelectedIndex = 1
+        form.btn_save.PerformClick()
+        Assert.That(Dialogs.LastMessage(), [Is].EqualTo("Invalid Password"))
+        form.DeleteScheduler.PerformClick()
+        Assert.That(Dialogs.LastMessage(), [Is].EqualTo("Invalid Password"))
+        Assert.That(Rows(form), [Is].EqualTo(before))
+
+        form.Dispose()
+        AddInHost.Ribbon.frmschduler.PerformClick()
+        Dialogs.Pump()
+        Assert.That(Dialogs.LastMessage(), [Is].EqualTo("Invalid Password"))
+    End Sub
+
+    <Test>
+    Public Sub TheDatePickersFollowTheChosenRowAndTheCalendar()
+        Dim due As New Date(Now.Year + 1, 3, 15, 10, 0, 0)
+        AddInHost.Start()
+        AddInHost.LogIn()
+        Schedule("Spring", "971504567890", CInt((due - Now).TotalMinutes))
+        AddInHost.Ribbon.frmschduler.PerformClick()
+        Dialogs.Pump()
+        Dim form As frmScheduler = System.Windows.Forms.Application.OpenForms.OfType(Of frmScheduler)().Single()
+        form.listScheduledData.Items(0).Selected = True
+        Assert.That(form.combo_year.SelectedItem, [Is].EqualTo(due.Year))
+        Assert.That(form.combo_month.SelectedIndex, [Is].EqualTo(2))
+        Assert.That(form.combo_dd.SelectedItem, [Is].EqualTo(15))
+
+        ' Day-first dates change nothing: a leap February has 29 days and March 31.
+        AddInHost.DayFirst(Sub()
+                               form.combo_year.SelectedItem = form.combo_year.Items.Cast(Of Integer)().First(Function(y) Date.IsLeapYear(y))
+                               form.combo_month.SelectedIndex = 1
+                               Assert.That(form.combo_dd.Items.Count, [Is].EqualTo(29))
+                               form.combo_month.SelectedIndex = 2
+                               Assert.That(form.combo_dd.Items.Count, [Is].EqualTo(31))
+                           End Sub)
     End Sub
 End Class

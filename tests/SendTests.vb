@@ -12,13 +12,14 @@ Public Class SendTests
     <Test>
     Public Sub SendFillsPlaceholdersForARowRangeWithTheChosenSender()
         Dim form As FrmSendSMS = AddInHost.OpenSendForm()
+        AddInHost.App.ActiveSheet.Range("B2").Value = "+971501234567"
         form.cmbMobileNumbersCell.SelectedIndex = 1
         form.txtMsg1.Text = "Hi #A#, you owe #C#"
         form.txtStartRow.Text = "2" : form.txtEndRow.Text = "4"
         form.Combo_SenderID.SelectedItem = "SHOP"
         form.cmdSend.PerformClick()
         Assert.That(Dialogs.LastMessage(), [Is].EqualTo("3 SMS Messages Sent"))
-        Assert.That(Texts(), [Is].EqualTo({"971501234567:Hi Ann, you owe 120", "971502345678:Hi Bob, you owe 75", "971503456789:Hi Chitra, you owe 310"}))
+        Assert.That(Texts(), [Is].EqualTo({"+971501234567:Hi Ann, you owe 120", "971502345678:Hi Bob, you owe 75", "971503456789:Hi Chitra, you owe 310"}))
         Assert.That(AddInHost.Gateway.Messages.All(Function(m) m.Sender = "SHOP" AndAlso m.Kind = "N" AndAlso Not m.Concatenated), [Is].True)
         Assert.That(AddInHost.Gateway.Users("demo").Credits, [Is].EqualTo(4997))
     End Sub
@@ -33,6 +34,16 @@ Public Class SendTests
         form.cmdSend.PerformClick()
         Assert.That(Dialogs.LastMessage(), [Is].EqualTo("3 SMS Messages Sent"))
         Assert.That(Texts(), [Is].EqualTo({"971501234567:Dear Ann", "971503456789:Dear Chitra", "971504567890:Dear Dara"}))
+
+        ' Rows listed out of order, plain and language text.
+        form.txtRows.Text = "5,2"
+        form.cmdSend.PerformClick()
+        Assert.That(Dialogs.LastMessage(), [Is].EqualTo("2 SMS Messages Sent"))
+        form.txtMsg1.Text = "مرحبا يا #A#"
+        form.txtRows.Text = "3,2"
+        form.cmdSend.PerformClick()
+        Assert.That(Dialogs.LastMessage(), [Is].EqualTo("2 SMS Messages Sent"))
+        Assert.That(Texts().Skip(3), [Is].EqualTo({"971504567890:Dear Dara", "971501234567:Dear Ann", "971502345678:مرحبا يا Bob", "971501234567:مرحبا يا Ann"}))
     End Sub
 
     <Test>
@@ -80,14 +91,21 @@ Public Class SendTests
     <Test>
     Public Sub ALanguageMessageGoesThroughTheHexPageAsTyped()
         Dim form As FrmSendSMS = AddInHost.OpenSendForm()
+        AddInHost.App.ActiveSheet.Range("B2").Value = "+971501234567"
         form.cmbMobileNumbersCell.SelectedIndex = 1
         form.txtMsg1.Text = "مرحبا #A#، رصيدك #C#"
         form.txtStartRow.Text = "2" : form.txtEndRow.Text = "3"
         form.cmdSend.PerformClick()
         Assert.That(AddInHost.Gateway.Pages, Has.Member("SMS_Excel_1/Save_UnicodeExcelData_v1.asp"))
         Assert.That(Dialogs.LastMessage(), [Is].EqualTo("2 SMS Messages Sent"))
-        Assert.That(Texts(), [Is].EqualTo({"971501234567:مرحبا Ann، رصيدك 120", "971502345678:مرحبا Bob، رصيدك 75"}))
+        Assert.That(Texts(), [Is].EqualTo({"+971501234567:مرحبا Ann، رصيدك 120", "971502345678:مرحبا Bob، رصيدك 75"}))
         Assert.That(AddInHost.Gateway.Messages(0).Kind, [Is].EqualTo("OL"))
+
+        ' The header row has no mobile number: nothing is sent, and that is said.
+        form.txtStartRow.Text = "1" : form.txtEndRow.Text = "1"
+        form.cmdSend.PerformClick()
+        Assert.That(Dialogs.LastMessage(), [Is].EqualTo("0 SMS Messages Sent"))
+        Assert.That(AddInHost.Gateway.Messages.Count, [Is].EqualTo(2))
     End Sub
 
     <Test>
@@ -105,15 +123,34 @@ Public Class SendTests
         form.cmdSend.PerformClick()
         Assert.That(listed, [Is].EqualTo({"971501234567:Hi Ann", "971502345678:Hi Bob"}))
         Assert.That(AddInHost.SendPages(), [Is].Empty)
+        Assert.That(form.Cursor, [Is].EqualTo(Cursors.Default))
 
-        Dialogs.OnForm(Of frmPreviewSMS)(Sub(p) p.cmdSend.PerformClick())
+        Dim preview As frmPreviewSMS = Nothing
+        Dialogs.OnForm(Of frmPreviewSMS)(Sub(p)
+                                             preview = p
+                                             p.cmdSend.PerformClick()
+                                         End Sub)
         form.cmdSend.PerformClick()
         Assert.That(Texts(), [Is].EqualTo({"971501234567:Hi Ann", "971502345678:Hi Bob"}))
+        Assert.That(preview.IsDisposed, [Is].True)
     End Sub
 
     <Test>
     Public Sub SchedulerKeepsTheMessagesForTheChosenTimeAndRefusesThePast()
         Dim form As FrmSendSMS = AddInHost.OpenSendForm()
+        ' Choosing today picks the first time after this minute; a leap February has 29 days,
+        ' with day-first dates too.
+        Dim slot As Integer = (Now.Hour * 60 + Now.Minute) \ 5 + 1
+        form.combo_Times.SelectedIndex = 0
+        form.combo_dd.SelectedIndex = -1
+        form.combo_dd.SelectedIndex = Now.Day - 1
+        Assert.That({slot, (Now.Hour * 60 + Now.Minute) \ 5 + 1}.Select(Function(s) If(s > 287, 0, s)), Has.Member(form.combo_Times.SelectedIndex))
+        AddInHost.DayFirst(Sub()
+                               form.combo_year.SelectedItem = form.combo_year.Items.Cast(Of Integer)().First(Function(y) Date.IsLeapYear(y))
+                               form.combo_month.SelectedIndex = 1
+                               Assert.That(form.combo_dd.Items.Count, [Is].EqualTo(29))
+                           End Sub)
+
         form.cmbMobileNumbersCell.SelectedIndex = 1
         form.txtMsg1.Text = "Reminder for #A#"
         form.txtStartRow.Text = "2" : form.txtEndRow.Text = "3"
@@ -154,30 +191,48 @@ Public Class SendTests
         form.Dispose()
         form = AddInHost.OpenSendForm(False)
         Assert.That(form.combo_display_MsgNames.Items.Cast(Of String)(), [Is].EqualTo({"Due", "Thanks"}))
+        Assert.That(form.Combo_SenderID.Items.Cast(Of String)(), [Is].EqualTo({"SELVALIA", "SHOP"}))
         form.combo_display_MsgNames.SelectedItem = "Thanks"
         Assert.That(form.txtMsg1.Text, [Is].EqualTo("Thank you #A#"))
         form.btn_DeleteMsg.PerformClick()
         Assert.That(Dialogs.LastMessage(), [Is].EqualTo("Successfully Deleted!!!"))
         Assert.That(form.combo_display_MsgNames.Items.Cast(Of String)(), [Is].EqualTo({"Due"}))
         Assert.That(AddInHost.Gateway.Users("demo").Templates.Select(Function(t) t.Key), [Is].EqualTo({"Due"}))
+
+        ' Refused by the gateway: the reason is shown and the list stays as it is.
+        AddInHost.Gateway.Users("demo").Password = "changed"
+        form.SaveMsgChkBox.Checked = True
+        form.txt_MsgName.Text = "Late"
+        form.SaveMsgBtn.PerformClick()
+        Assert.That(Dialogs.LastMessage(), [Is].EqualTo("Invalid Password"))
+        form.SaveMsgChkBox.Checked = False
+        form.combo_display_MsgNames.SelectedItem = "Due"
+        form.btn_DeleteMsg.PerformClick()
+        Assert.That(Dialogs.LastMessage(), [Is].EqualTo("Invalid Password"))
+        Assert.That(form.combo_display_MsgNames.Items.Cast(Of String)(), [Is].EqualTo({"Due"}))
     End Sub
 
     <Test>
     Public Sub DisplaySenderidsLogsInAndLoadsTemplatesAndSenderIds()
         AddInHost.Start()
-        Dim post As New ClsPostInfo(GlobalSubs.gstrServer, "")
-        post.PostInfo("SMS_Excel_1/SaveUserMessageExcel07.asp", "SaveMsg=Hello&MsgName=Greeting&user=demo&passwd=demo123")
-        ' Logged out, the login asked for on opening is cancelled: nothing is loaded.
+        AddInHost.LogIn()
+        ' Refused on opening (a blocked account): the reason is shown and nothing is loaded.
+        AddInHost.Gateway.Users("demo").Blocked = True
         Dim form As FrmSendSMS = AddInHost.OpenSendForm(False)
+        Assert.That(Dialogs.Messages, Has.Member("Your account has been blocked"))
         Assert.That(form.combo_display_MsgNames.Items, [Is].Empty)
         Assert.That(form.Disp_send_btn.Visible, [Is].True)
+        AddInHost.Gateway.Users("demo").Blocked = False
+        Dim post As New ClsPostInfo(GlobalSubs.gstrServer, "")
+        post.PostInfo("SMS_Excel_1/SaveUserMessageExcel07.asp", "SaveMsg=Hello&MsgName=Greeting&user=demo&passwd=demo123")
+        AddInHost.Ribbon.btnMbLogout.PerformClick()
         Dialogs.OnForm(Of FrmLogin)(Sub(f)
                                         f.txtUsername.Text = "demo" : f.txtPasswd.Text = "demo123"
                                         f.cmdLogin.PerformClick()
                                     End Sub)
         form.Disp_send_btn.PerformClick()
         Assert.That(form.combo_display_MsgNames.Items.Cast(Of String)().ToList(), [Is].EqualTo({"Greeting"}))
-        Assert.That(form.Combo_SenderID.Items.Cast(Of String)().Distinct(), [Is].EqualTo({"SELVALIA", "SHOP"}))
+        Assert.That(form.Combo_SenderID.Items.Cast(Of String)(), [Is].EqualTo({"SELVALIA", "SHOP"}))
     End Sub
 
     <Test>
@@ -200,7 +255,7 @@ Public Class SendTests
         Dim form As FrmSendSMS = AddInHost.OpenSendForm()
         form.SelectAllRadio.Checked = True
         Assert.That(form.txtStartRow.Text, [Is].EqualTo("1"))
-        Assert.That(form.txtEndRow.Text, [Is].EqualTo("6"))
+        Assert.That(form.txtEndRow.Text, [Is].EqualTo("5"))
         Assert.That(form.optRowRange.Checked, [Is].True)
     End Sub
 
