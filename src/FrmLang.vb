@@ -59,7 +59,7 @@ Public Class FrmLang
             End If
             ' The file name is the combo text plus ".xml", e.g. "English" gives ".../English.xml".
             GlobalSubs.xmlDoc.Load(Mainurl & GlobalSubs.selectedLanguage & ".xml")                                  'LOAD XML 
-            GlobalSubs.globalRibbonObj.ChangeRibbonLables()                                                         'RELOAD ALL RIBBON LABEL WITH SELECTED LANGUAGE 
+            GlobalSubs.globalRibbonObj.ChangeRibbonLabels()                                                         'RELOAD ALL RIBBON LABEL WITH SELECTED LANGUAGE 
         Catch ex As Exception
             ' With xmlDoc cleared, the next Load of this form throws in its first Try and shows
             ' the built-in captions.

@@ -53,7 +53,7 @@ Partial Class Ribbon1
         Me.btnMbModeSubmit = Me.Factory.CreateRibbonButton()
         Me.btnMbProxySet = Me.Factory.CreateRibbonButton()
         Me.btnMbLang = Me.Factory.CreateRibbonButton()
-        Me.frmschduler = Me.Factory.CreateRibbonButton()
+        Me.btnMbScheduler = Me.Factory.CreateRibbonButton()
         Me.Separator3 = Me.Factory.CreateRibbonSeparator()
         Me.btnMbIDemo = Me.Factory.CreateRibbonButton()
         Me.Separator4 = Me.Factory.CreateRibbonSeparator()
@@ -97,7 +97,7 @@ Partial Class Ribbon1
         Me.Menu1.Items.Add(Me.btnMbModeSubmit)
         Me.Menu1.Items.Add(Me.btnMbProxySet)
         Me.Menu1.Items.Add(Me.btnMbLang)
-        Me.Menu1.Items.Add(Me.frmschduler)
+        Me.Menu1.Items.Add(Me.btnMbScheduler)
         Me.Menu1.Items.Add(Me.Separator3)
         Me.Menu1.Items.Add(Me.btnMbIDemo)
         Me.Menu1.Items.Add(Me.Separator4)
@@ -156,11 +156,11 @@ Partial Class Ribbon1
         Me.btnMbLang.Name = "btnMbLang"
         Me.btnMbLang.ShowImage = True
         '
-        'frmschduler
+        'btnMbScheduler
         '
-        Me.frmschduler.Label = "Scheduler"
-        Me.frmschduler.Name = "frmschduler"
-        Me.frmschduler.ShowImage = True
+        Me.btnMbScheduler.Label = "Scheduler"
+        Me.btnMbScheduler.Name = "btnMbScheduler"
+        Me.btnMbScheduler.ShowImage = True
         '
         'Separator3
         '
@@ -273,7 +273,7 @@ Partial Class Ribbon1
     Friend WithEvents btnTbModeSubmit As Microsoft.Office.Tools.Ribbon.RibbonButton
     Friend WithEvents ButtonGroup1 As Microsoft.Office.Tools.Ribbon.RibbonButtonGroup
     Friend WithEvents btnTbProxySet As Microsoft.Office.Tools.Ribbon.RibbonButton
-    Friend WithEvents frmschduler As Microsoft.Office.Tools.Ribbon.RibbonButton
+    Friend WithEvents btnMbScheduler As Microsoft.Office.Tools.Ribbon.RibbonButton
     Friend WithEvents btnMbLang As Microsoft.Office.Tools.Ribbon.RibbonButton
     Friend WithEvents btnTbLangSet As Microsoft.Office.Tools.Ribbon.RibbonButton
 End Class

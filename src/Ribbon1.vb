@@ -45,7 +45,7 @@ Partial Public Class Ribbon1
         End Try
     End Sub
 
-    Public Sub ChangeRibbonLables()
+    Public Sub ChangeRibbonLabels()
         Try
             ' Each label takes the text of the first matching node in the loaded language
             ' document, or the English default if there is none. Any exception stops the remaining
@@ -63,7 +63,7 @@ Partial Public Class Ribbon1
 
             Me.btnMbGetBalance.Label = If(GlobalSubs.xmlDoc.SelectNodes("//GetCreditBalance")(0) Is Nothing, "Get Credits Balance", GlobalSubs.xmlDoc.SelectNodes("//GetCreditBalance")(0).InnerText)
             Me.btnMbProxySet.Label = If(GlobalSubs.xmlDoc.SelectNodes("//ProxySettings")(0) Is Nothing, "Proxy Settings", GlobalSubs.xmlDoc.SelectNodes("//ProxySettings")(0).InnerText)
-            Me.frmschduler.Label = If(GlobalSubs.xmlDoc.SelectNodes("//Scheduler")(0) Is Nothing, "Scheduler", GlobalSubs.xmlDoc.SelectNodes("//Scheduler")(0).InnerText)
+            Me.btnMbScheduler.Label = If(GlobalSubs.xmlDoc.SelectNodes("//Scheduler")(0) Is Nothing, "Scheduler", GlobalSubs.xmlDoc.SelectNodes("//Scheduler")(0).InnerText)
             Me.btnMbLang.Label = If(GlobalSubs.xmlDoc.SelectNodes("//Language")(0) Is Nothing, "Language", GlobalSubs.xmlDoc.SelectNodes("//Language")(0).InnerText)
             Me.btnMbIDemo.Label = If(GlobalSubs.xmlDoc.SelectNodes("//InteractiveDemo")(0) Is Nothing, "Interactive Demo", GlobalSubs.xmlDoc.SelectNodes("//InteractiveDemo")(0).InnerText)
             Me.btnMbLogout.Label = If(GlobalSubs.xmlDoc.SelectNodes("//LogOut")(0) Is Nothing, "Logout", GlobalSubs.xmlDoc.SelectNodes("//LogOut")(0).InnerText)
@@ -236,7 +236,7 @@ Partial Public Class Ribbon1
         End Try
     End Sub
 
-    Private Sub frmschduler_Click(ByVal sender As System.Object, ByVal e As Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs) Handles frmschduler.Click
+    Private Sub btnMbScheduler_Click(ByVal sender As System.Object, ByVal e As Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs) Handles btnMbScheduler.Click
         Dim frmObj As New frmScheduler
         Try
             frmObj.Show()

@@ -21,7 +21,7 @@ Public Class BuildTests
             "<GetCreditBalance>Guthaben</GetCreditBalance><ProxySettings>Proxy</ProxySettings><Language>Sprache</Language>" &
             "<Login>Anmelden</Login><Scheduler>Planer</Scheduler><InteractiveDemo>Demo</InteractiveDemo><LogOut>Abmelden</LogOut></Labels>")
         Try
-            ribbon.ChangeRibbonLables()
+            ribbon.ChangeRibbonLabels()
         Finally
             GlobalSubs.xmlDoc = New Xml.XmlDocument()
         End Try

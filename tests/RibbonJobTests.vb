@@ -76,7 +76,7 @@ Public Class RibbonJobTests
         form.txtStartRow.Text = "2" : form.txtEndRow.Text = "2"
         form.cmdSend.PerformClick()
         Assert.That(AddInHost.Gateway.Messages.Single().User, [Is].EqualTo("pat&co"))
-        ribbon.frmschduler.PerformClick()
+        ribbon.btnMbScheduler.PerformClick()
         Dialogs.Pump()
         Assert.That(Dialogs.Messages, Has.No.Member("Invalid User Name"))
     End Sub
@@ -132,7 +132,7 @@ Public Class RibbonJobTests
             form.btn_Lang_select.PerformClick()
             Assert.That(ribbon.btnTbLangSet.Label, [Is].EqualTo("اللغة"))
             Assert.That(ribbon.btnMbLogout.Label, [Is].EqualTo("خروج"))
-            Assert.That(ribbon.frmschduler.Label, [Is].EqualTo("الجدولة"))
+            Assert.That(ribbon.btnMbScheduler.Label, [Is].EqualTo("الجدولة"))
         Finally
             IO.File.Delete(broken)
             GlobalSubs.ExcelLanguages.Clear()

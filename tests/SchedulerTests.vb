@@ -17,7 +17,7 @@ Public Class SchedulerTests
         AddInHost.LogIn()
         Schedule("Payday", "971501234567,971502345678", 120)
         Schedule("Promo", "971503456789", 300)
-        AddInHost.Ribbon.frmschduler.PerformClick()
+        AddInHost.Ribbon.btnMbScheduler.PerformClick()
         Dialogs.Pump()
         Return System.Windows.Forms.Application.OpenForms.OfType(Of frmScheduler)().Single()
     End Function
@@ -101,7 +101,7 @@ Public Class SchedulerTests
         Assert.That(Rows(form), [Is].EqualTo(before))
 
         form.Dispose()
-        AddInHost.Ribbon.frmschduler.PerformClick()
+        AddInHost.Ribbon.btnMbScheduler.PerformClick()
         Dialogs.Pump()
         Assert.That(Dialogs.LastMessage(), [Is].EqualTo("Invalid Password"))
     End Sub
@@ -112,7 +112,7 @@ Public Class SchedulerTests
         AddInHost.Start()
         AddInHost.LogIn()
         Schedule("Spring", "971504567890", CInt((due - Now).TotalMinutes))
-        AddInHost.Ribbon.frmschduler.PerformClick()
+        AddInHost.Ribbon.btnMbScheduler.PerformClick()
         Dialogs.Pump()
         Dim form As frmScheduler = System.Windows.Forms.Application.OpenForms.OfType(Of frmScheduler)().Single()
         form.listScheduledData.Items(0).Selected = True
