@@ -91,7 +91,7 @@ Public Class FrmLogin
 
     End Sub
 
-    Private Sub cmdCancel_Click1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdCancel.Click
+    Private Sub cmdCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdCancel.Click
         Me.Dispose()
     End Sub
 

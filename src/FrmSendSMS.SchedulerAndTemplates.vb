@@ -195,7 +195,7 @@ Partial Public Class FrmSendSMS
 
     End Sub
 
-    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Disp_send_btn.Click
+    Private Sub Disp_send_btn_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Disp_send_btn.Click
 
         ' The login dialog is modal, so nothing below runs until it closes.
         If IsUserLoggedIn = False Then

@@ -4,7 +4,7 @@ Imports System.Object
 Imports System.Random
 
 Public Class frmScheduler
-    Private Sub frmSchduler_load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
+    Private Sub frmScheduler_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
         Dim rcnt As Integer, aaryData() As String
         Dim tstr As String, iIndex As Integer
 
