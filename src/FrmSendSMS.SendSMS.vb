@@ -18,15 +18,15 @@ Partial Public Class FrmSendSMS
         Dim intLoop As Integer, j As Integer, RowsCnt As Long
         Dim oPostInfo As New ClsPostInfo(gstrServer, gintPort)
         Dim oSendingInfo As New FrmDisplay
-        Dim Spl_Characters As String = "N"
+        Dim strSmsType As String = "N"
         Dim aryNumbers(), Sender_ID As String
         Dim aryCells() As String
         Dim aryRows() As Long = Nothing
         Dim aryMobNumbersList As StringBuilder = New StringBuilder("")
         Dim MMCellData As String = ""
         Dim intMsgLen As Integer, strSplCharacters As String
-        Dim strSMSData As String, strLastRow As String, intRowCnt As Integer, rsImportData As StringBuilder = New StringBuilder("")
-        Dim objStrMobNum As Object, strMsg As String
+        Dim strSMSData As String, strMobileColumn As String, intEndHash As Integer, rsImportData As StringBuilder = New StringBuilder("")
+        Dim objPostData As Object, strMsg As String
         Try
             If IsUserLoggedIn = False Then
                 Dim oFrmLogin As FrmLogin
@@ -41,7 +41,7 @@ Partial Public Class FrmSendSMS
             ' The gateway's "tos" field is "N" unless flash is ticked, in which case it is
             ' "FLASH".
             If FlashCheckBox.Checked = "True" Then
-                Spl_Characters = "FLASH"
+                strSmsType = "FLASH"
             End If
             If optRowRange.Checked = True Then
                 StartRowNumber = CLng(txtStartRow.Text)
@@ -84,8 +84,8 @@ Partial Public Class FrmSendSMS
                 End If
                 ' This holds the column letter of the mobile numbers, not a row. It is joined
                 ' with the row number to form an address, e.g. "B" & 12 gives "B12".
-                strLastRow = Trim(cmbMobileNumbersCell.Text)
-                If strLastRow = "" Then
+                strMobileColumn = Trim(cmbMobileNumbersCell.Text)
+                If strMobileColumn = "" Then
                     MsgBox("Invalid format at first row", MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, "SelvaLia.com")
                     Exit Try
                 End If
@@ -101,13 +101,13 @@ Partial Public Class FrmSendSMS
                     If intLoop = 0 Then
                         Exit Do
                     End If
-                    intRowCnt = InStr(intLoop + 1, strMsg, "#")
-                    If intRowCnt = 0 Then
+                    intEndHash = InStr(intLoop + 1, strMsg, "#")
+                    If intEndHash = 0 Then
                         Exit Do
                     End If
                     ReDim Preserve aryCells(j)
-                    aryCells(j) = Mid(strMsg, intLoop + 1, intRowCnt - intLoop - 1)
-                    intLoop = intRowCnt + 1
+                    aryCells(j) = Mid(strMsg, intLoop + 1, intEndHash - intLoop - 1)
+                    intLoop = intEndHash + 1
                     j = j + 1
                 Loop
 
@@ -125,7 +125,7 @@ Partial Public Class FrmSendSMS
                     System.Windows.Forms.Application.DoEvents()
                     ' Rows whose mobile cell is not numeric are skipped entirely: they are not
                     ' counted, previewed or given cell data.
-                    If IsNumeric(.ActiveSheet.Range(strLastRow & StartRowNumber).Value) Then
+                    If IsNumeric(.ActiveSheet.Range(strMobileColumn & StartRowNumber).Value) Then
                         strSMSData = strMsg
 
                         ' After the For loop below, j equals UBound(aryCells) + 1, so this
@@ -186,20 +186,20 @@ Partial Public Class FrmSendSMS
                         ' Used as the preview array index starting at 1, so slot 0 stays
                         ' unused. It is also the count shown in the success message.
                         SentMessage += 1
-                        If IsNumeric(.ActiveSheet.Range(strLastRow & StartRowNumber).Value) Then
+                        If IsNumeric(.ActiveSheet.Range(strMobileColumn & StartRowNumber).Value) Then
                             If aryMobNumbersList.ToString() = "" Then
                                 ' Numbers are comma-joined, and the comma count later picks
                                 ' the endpoint.
-                                aryMobNumbersList.Append(.ActiveSheet.Range(strLastRow & StartRowNumber).Value)
+                                aryMobNumbersList.Append(.ActiveSheet.Range(strMobileColumn & StartRowNumber).Value)
                             Else
-                                aryMobNumbersList.Append("," & .ActiveSheet.Range(strLastRow & StartRowNumber).Value)
+                                aryMobNumbersList.Append("," & .ActiveSheet.Range(strMobileColumn & StartRowNumber).Value)
                             End If
                         Else
                             If optRowRange.Checked = True Then
                                 If EndRowNumber = 0 Then
                                     If j = 0 Then
                                         If aryMobNumbersList.ToString = "" Then
-                                            MsgBox("Invalid mobile number in column of " & strLastRow & StartRowNumber, MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, "SelvaLia.com")
+                                            MsgBox("Invalid mobile number in column of " & strMobileColumn & StartRowNumber, MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, "SelvaLia.com")
                                         End If
                                         Exit While
                                     End If
@@ -210,7 +210,7 @@ Partial Public Class FrmSendSMS
                             End If
                             oSendingInfo.Dispose()
                             Cursor = Cursors.Default
-                            MsgBox("Invalid mobile number in column of " & strLastRow & StartRowNumber, MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, "SelvaLia.com")
+                            MsgBox("Invalid mobile number in column of " & strMobileColumn & StartRowNumber, MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, "SelvaLia.com")
                             Exit Try
                         End If
                         ' When any listed character occurs, the length comes from
@@ -257,7 +257,7 @@ Partial Public Class FrmSendSMS
                             ReDim Preserve msgarray(SentMessage)
                             ReDim Preserve mnoArray(SentMessage)
                             msgarray(SentMessage) = strSMSData
-                            mnoArray(SentMessage) = Replace(Replace(.ActiveSheet.Range(strLastRow & StartRowNumber).Value, ".", ""), "-", "")
+                            mnoArray(SentMessage) = Replace(Replace(.ActiveSheet.Range(strMobileColumn & StartRowNumber).Value, ".", ""), "-", "")
                         End If
 
                     End If
@@ -331,18 +331,18 @@ Partial Public Class FrmSendSMS
                 End If
                 ' The template strMsg is posted, not the per-row text. Per-row values travel
                 ' only in MMCellData.
-                objStrMobNum = "mobilenumber=" & HttpUtility.UrlEncode(aryMobNumbersList.ToString)
-                objStrMobNum = objStrMobNum & "&message=" & HttpUtility.UrlEncode(strMsg)
-                objStrMobNum = objStrMobNum & "&MMCellData=" & HttpUtility.UrlEncode(MMCellData)
-                objStrMobNum = objStrMobNum & "&user=" & HttpUtility.UrlEncode(Trim(gstrSMSUserName))
-                objStrMobNum = objStrMobNum & "&passwd=" & HttpUtility.UrlEncode(Trim(gstrSMSPasswd))
-                objStrMobNum = objStrMobNum & "&ver=1.0"
-                objStrMobNum = objStrMobNum & "&sendername=" & HttpUtility.UrlEncode(Trim(Sender_ID))
-                objStrMobNum = objStrMobNum & "&tos=" & Spl_Characters
+                objPostData = "mobilenumber=" & HttpUtility.UrlEncode(aryMobNumbersList.ToString)
+                objPostData = objPostData & "&message=" & HttpUtility.UrlEncode(strMsg)
+                objPostData = objPostData & "&MMCellData=" & HttpUtility.UrlEncode(MMCellData)
+                objPostData = objPostData & "&user=" & HttpUtility.UrlEncode(Trim(gstrSMSUserName))
+                objPostData = objPostData & "&passwd=" & HttpUtility.UrlEncode(Trim(gstrSMSPasswd))
+                objPostData = objPostData & "&ver=1.0"
+                objPostData = objPostData & "&sendername=" & HttpUtility.UrlEncode(Trim(Sender_ID))
+                objPostData = objPostData & "&tos=" & strSmsType
                 If blnResumeAsc = True Then
-                    objStrMobNum = objStrMobNum & "&IsConcatSMS=1"
+                    objPostData = objPostData & "&IsConcatSMS=1"
                 Else
-                    objStrMobNum = objStrMobNum & "&IsConcatSMS=0"
+                    objPostData = objPostData & "&IsConcatSMS=0"
                 End If
                 If chkSetScheduler.Checked = True Then
                     ' Both scheduler lists may start with a separator, and one leading
@@ -354,24 +354,23 @@ Partial Public Class FrmSendSMS
                         ScheduledAfterMinutes = Mid(ScheduledAfterMinutes, 2, Len(ScheduledAfterMinutes) - 1)
                     End If
 
-                    objStrMobNum = objStrMobNum & "&schedulerName=" & HttpUtility.UrlEncode(strSchedulerNames)
-                    objStrMobNum = objStrMobNum & "&ScheduledAfterMinutes=" & ScheduledAfterMinutes
-                    strSMSData = oPostInfo.PostInfo("SMS_Excel_1/SaveSchedulerData_Excel.aspx", objStrMobNum)
+                    objPostData = objPostData & "&schedulerName=" & HttpUtility.UrlEncode(strSchedulerNames)
+                    objPostData = objPostData & "&ScheduledAfterMinutes=" & ScheduledAfterMinutes
+                    strSMSData = oPostInfo.PostInfo("SMS_Excel_1/SaveSchedulerData_Excel.aspx", objPostData)
                 Else
 
                     ' More than 1000 recipients go to the bulk endpoint. Split on "," gives
                     ' one entry per number.
                     If aryMobNumbersList.ToString.Split(",").Length <= 1000 Then
-                        strSMSData = oPostInfo.PostInfo("SMS_Excel_1/SaveExcelData_v2.asp", objStrMobNum)
+                        strSMSData = oPostInfo.PostInfo("SMS_Excel_1/SaveExcelData_v2.asp", objPostData)
                     Else
-                        strSMSData = oPostInfo.PostInfo("SMS_Excel_1/SaveBulkSMS.aspx", objStrMobNum)
+                        strSMSData = oPostInfo.PostInfo("SMS_Excel_1/SaveBulkSMS.aspx", objPostData)
                     End If
 
                 End If
-                Dim strErr As String = strSMSData
                 ' Known gateway reply codes are mapped to messages, and any other reply is
                 ' shown as received.
-                Select Case strErr
+                Select Case strSMSData
                     Case "000"
                         If chkSetScheduler.Checked = True Then
                             ErrMsg = SentMessage & " SMS(s) Scheduled Successfully. Credits will be deducted at the time of sending SMS!!!"
