@@ -39,13 +39,13 @@ Partial Public Class FrmSendSMS
     ''' </summary>
     Function SendUnicodeSMS() As Boolean
         Dim tmpmsg As String = ""
-        Dim MMCellData As String = ""
+        Dim strMobileNumbers As String = ""
         Dim arrMsg() As String = Nothing
         Dim unicodemessage As String = ""
-        Dim msg_array() As Long = Nothing
+        Dim aryRows() As Long = Nothing
         Dim objPostInfo As New ClsPostInfo(GlobalSubs.gstrServer, GlobalSubs.gintPort)
         Dim FrmWait As New FrmDisplay()
-        Dim count2 As String
+        Dim strReply As String
         Dim sender As String = Nothing
         Dim group As String = "OL"
         Dim Try_message As String = Nothing
@@ -68,7 +68,7 @@ Partial Public Class FrmSendSMS
                 Exit Function
             End If
 
-            Dim blnScheduled As Boolean = False
+            Dim blnLongMessage As Boolean = False
             SendUnicodeSMS = False
             Dim intStart, intEnd As Long
             If optRowRange.Checked Then
@@ -77,9 +77,9 @@ Partial Public Class FrmSendSMS
                 intStart = CLng(txtStartRow.Text)
                 intEnd = Val(txtEndRow.Text)
             ElseIf optRows.Checked Then
-                msg_array = Get_ExcelRows(Trim(txtRows.Text))
-                intStart = msg_array(0)
-                intEnd = msg_array(UBound(msg_array))
+                aryRows = Get_ExcelRows(Trim(txtRows.Text))
+                intStart = aryRows(0)
+                intEnd = aryRows(UBound(aryRows))
                 ' Row 0 at the front of the parsed list is treated as a malformed row list.
                 If intStart = 0 Then
                     txtRows.Focus()
@@ -183,16 +183,16 @@ Partial Public Class FrmSendSMS
                         msgCount = msgCount + 1
 
                         If IsNumeric(.ActiveSheet.Range(strColumn & intStart).Value) Then
-                            If MMCellData = "" Then
-                                MMCellData = .ActiveSheet.Range(strColumn & intStart).Value
+                            If strMobileNumbers = "" Then
+                                strMobileNumbers = .ActiveSheet.Range(strColumn & intStart).Value
                             Else
-                                MMCellData = MMCellData & "," & .ActiveSheet.Range(strColumn & intStart).Value
+                                strMobileNumbers = strMobileNumbers & "," & .ActiveSheet.Range(strColumn & intStart).Value
                             End If
                         Else
                             If optRowRange.Checked Then
                                 If intEnd = 0 Then
                                     If i = 0 Then
-                                        If MMCellData = "" Then
+                                        If strMobileNumbers = "" Then
                                             MsgBox("Invalid mobile number in column of " & strColumn & intStart, vbCritical, "SelvaLia.com")
                                         End If
                                         Exit While
@@ -208,9 +208,9 @@ Partial Public Class FrmSendSMS
 
                         End If
 
-                        If Len(tmpmsg) > 280 And blnScheduled = False Then
+                        If Len(tmpmsg) > 280 And blnLongMessage = False Then
                             Me.Cursor = Cursors.Default
-                            blnScheduled = True
+                            blnLongMessage = True
                             Me.Cursor = Cursors.WaitCursor
                         End If
 
@@ -243,12 +243,12 @@ Partial Public Class FrmSendSMS
                         End If
                     End If
                     If optRows.Checked Then
-                        ' Index 0 of msg_array was used as the first row, so the walk continues
+                        ' Index 0 of aryRows was used as the first row, so the walk continues
                         ' from index 1.
-                        If (count > UBound(msg_array)) Then
+                        If (count > UBound(aryRows)) Then
                             Exit While
                         End If
-                        intStart = msg_array(count)
+                        intStart = aryRows(count)
                         count = count + 1
                     End If
                 End While
@@ -266,7 +266,7 @@ Partial Public Class FrmSendSMS
                     ' If the preview is closed without confirming, the buffers are cleared and
                     ' nothing is posted.
                     If GlobalSubs.ContinueFromPreview = False Then
-                        msg_array = Nothing
+                        aryRows = Nothing
                         GlobalSubs.msgarray = Nothing
                         GlobalSubs.mnoArray = Nothing
                         frmPreview.Dispose()
@@ -275,7 +275,7 @@ Partial Public Class FrmSendSMS
                     End If
                 Else
                     MsgBox("There Is No Mobile Number In Specified Range.", MsgBoxStyle.Information, "www.selvalia.com")
-                    msg_array = Nothing
+                    aryRows = Nothing
                     FrmWait2.Dispose()
                     Exit Function
                 End If
@@ -292,7 +292,7 @@ Partial Public Class FrmSendSMS
 
             FrmWait.Label1.Text = "Please wait - Sending SMS Messages " & msgCount
             Application.DoEvents()
-            If Not MMCellData = "" Then
+            If Not strMobileNumbers = "" Then
                 If String.IsNullOrEmpty(Combo_SenderID.SelectedIndex.ToString()) Then
                     sender = "SOLNEVAN"
                 End If
@@ -304,7 +304,7 @@ Partial Public Class FrmSendSMS
                 ' Numbers are sent comma-separated. Only numeric cells are ever appended here. The
                 ' message field carries the hex-encoded template, and the per-row values travel in
                 ' MMCellData.
-                submitData = "" & "mobilenumber=" & HttpUtility.UrlEncode(MMCellData)
+                submitData = "" & "mobilenumber=" & HttpUtility.UrlEncode(strMobileNumbers)
                 submitData = submitData & "&message=" & HttpUtility.UrlEncode(conStringToHex(strMsg))
                 submitData = submitData & "&MMCellData=" & HttpUtility.UrlEncode(unicodemessage)
                 submitData = submitData & "&user=" & HttpUtility.UrlEncode(Trim(GlobalSubs.gstrSMSUserName))
@@ -328,20 +328,20 @@ Partial Public Class FrmSendSMS
 
                     submitData = submitData & "&schedulerName=" & HttpUtility.UrlEncode(strSchedulerNames)
                     submitData = submitData & "&ScheduledAfterMinutes=" & ScheduledAfterMinutes
-                    count2 = objPostInfo.PostInfo("SMS_Excel_1/SaveSchedulerData_Excel.aspx", submitData)
+                    strReply = objPostInfo.PostInfo("SMS_Excel_1/SaveSchedulerData_Excel.aspx", submitData)
                 Else
                     ' More than 1000 numbers go to the bulk endpoint instead.
-                    If MMCellData.Split(",").Length <= 1000 Then
-                        count2 = objPostInfo.PostInfo("SMS_Excel_1/Save_UnicodeExcelData_v1.asp", submitData)
+                    If strMobileNumbers.Split(",").Length <= 1000 Then
+                        strReply = objPostInfo.PostInfo("SMS_Excel_1/Save_UnicodeExcelData_v1.asp", submitData)
                     Else
-                        count2 = objPostInfo.PostInfo("SMS_Excel_1/SaveBulkSMS.aspx", submitData)
+                        strReply = objPostInfo.PostInfo("SMS_Excel_1/SaveBulkSMS.aspx", submitData)
 
                     End If
                 End If
 
                 ' These are gateway reply codes. Any reply not listed is shown to the user as it
                 ' is.
-                Select Case count2
+                Select Case strReply
                     Case "000"
                         If chkSetScheduler.Checked = True Then
                             messages = msgCount & " SMS(s) Scheduled Successfully. Credits will be deducted at the time of sending SMS!!!"
@@ -360,7 +360,7 @@ Partial Public Class FrmSendSMS
                         messages = "Error occured while sending SMS messages"
 
                     Case Else
-                        messages = count2
+                        messages = strReply
                 End Select
                 FrmWait.Dispose()
                 SendUnicodeSMS = True
@@ -371,7 +371,7 @@ Partial Public Class FrmSendSMS
             End If
 
 
-            Erase msg_array
+            Erase aryRows
             FrmWait.Dispose()
             MsgBox(messages, MsgBoxStyle.Information, "SelvaLia.com")
             Me.Cursor = Cursors.Default
