@@ -6,8 +6,8 @@ Partial Public Class FrmSendSMS
     ''' only then sends. Any failure exits without sending.
     ''' </summary>
     Private Sub cmdSend_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdSend.Click
-        Dim proper_msg As Date
-        Dim Frame_msg As String
+        Dim pickedDate As Date
+        Dim scheduledText As String
         Try
             If oApp.ActiveWorkbook Is Nothing Then
                 MsgBox("Work book does not exit. Please check", MsgBoxStyle.Critical, "SelvaLia.com")
@@ -73,9 +73,7 @@ Partial Public Class FrmSendSMS
             End If
 
             If (chkSetScheduler.Checked = True) Then
-                Dim StrLen As String
-                StrLen = Len(txt_SchedulerName.Text)
-                If StrLen < 4 Then
+                If Len(txt_SchedulerName.Text) < 4 Then
                     MsgBox("Scheduler Title Should Have Minimum 6 Characters.")
                     txt_SchedulerName.Focus()
                     Exit Sub
@@ -91,8 +89,8 @@ Partial Public Class FrmSendSMS
                 ' Builds text like "March/5/2025 09:30 AM" from the pickers. Assigning it to a
                 ' Date converts with the current culture, and text that won't convert throws into
                 ' the Catch below before IsDate runs.
-                proper_msg = combo_month.Text & "/" & combo_dd.Text & "/" & combo_year.Text & " " & combo_Times.Text
-                If (IsDate(proper_msg) And (proper_msg > Now)) Then
+                pickedDate = combo_month.Text & "/" & combo_dd.Text & "/" & combo_year.Text & " " & combo_Times.Text
+                If (IsDate(pickedDate) And (pickedDate > Now)) Then
 
                 Else
                     MsgBox("Please Select Date & Time Greater Than '" & Now, MsgBoxStyle.Information, "www.selvalia.com")
@@ -111,8 +109,8 @@ Partial Public Class FrmSendSMS
                 ' Rebuilt from Now plus whole minutes, so the confirmed time can differ from the
                 ' picked time by the current seconds; it renders like "Wednesday 05 Mar 2025 09:30
                 ' AM".
-                Frame_msg = scheduledDate.ToString("dddd dd MMM yyyy hh:mm tt")
-                If (MsgBox("Are You Sure You Want To Set Scheculer On " & vbLf & "'" & Frame_msg & "'", MsgBoxStyle.YesNo + MsgBoxStyle.Information, "www.selvalia.com") = MsgBoxResult.No) Then
+                scheduledText = scheduledDate.ToString("dddd dd MMM yyyy hh:mm tt")
+                If (MsgBox("Are You Sure You Want To Set Scheculer On " & vbLf & "'" & scheduledText & "'", MsgBoxStyle.YesNo + MsgBoxStyle.Information, "www.selvalia.com") = MsgBoxResult.No) Then
                     Exit Sub
                 Else
                 End If
