@@ -3,7 +3,7 @@ Public Class FrmLogin
 
     Private Sub cmdLogin_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdLogin.Click
 
-        Dim Post As New ClsPostInfo(gstrServer, CStr(gintPort))
+        Dim Post As New ClsPostInfo(gstrServer, gintPort)
         Dim strLoginStatus As String
         Dim strParameter As String
         Dim strResult As String

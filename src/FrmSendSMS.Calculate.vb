@@ -13,7 +13,7 @@ Partial Public Class FrmSendSMS
         Dim strBuilder1 As New System.Text.StringBuilder("")
         Dim strcontent As String = ""
         Dim arrVariables() As Long = Nothing
-        Dim objPostInfo As New ClsPostInfo(gstrServer, CStr(gintPort))
+        Dim objPostInfo As New ClsPostInfo(gstrServer, gintPort)
         Dim ShowProgress As New FrmDisplay
         Dim strMsg1 As String
         Dim MobileNum As String

@@ -214,7 +214,7 @@ Partial Public Class FrmSendSMS
             FreshTime = TimeLoop.AddMonths(index)
             combo_month.Items.Add(FreshTime.ToString("MMMM"))
         Next
-        TimeLoop = (System.Convert.ToDateTime(Now))
+        TimeLoop = Now
         ' Formatted with the same "MMMM" pattern, so the name matches an item exactly.
         combo_month.SelectedItem = TimeLoop.ToString("MMMM")
 
@@ -539,7 +539,7 @@ Partial Public Class FrmSendSMS
         ' Adding years in Load fires this before months exist. The guard skips BuildFromDate until
         ' a real month name is present.
         If combo_year.Text <> "" And combo_month.Text <> "" And combo_month.Text <> "combo_month" Then
-            BuildFromDate(CInt(combo_year.Text), CInt(combo_month.SelectedIndex + 1))
+            BuildFromDate(CInt(combo_year.Text), combo_month.SelectedIndex + 1)
         End If
     End Sub
 End Class

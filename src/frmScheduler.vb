@@ -34,7 +34,7 @@ Public Class frmScheduler
             combo_month.Items.Add(dtNewDate.ToString("MMMM"))
         Next
 
-        dt1 = Convert.ToDateTime(Now())
+        dt1 = Now()
         ' This fires the month handler, which fills the days and selects today.
         combo_month.SelectedItem = dt1.ToString("MMMM")
 
@@ -98,12 +98,12 @@ Public Class frmScheduler
     End Function
     Private Sub combo_year_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles combo_year.SelectedIndexChanged
         If combo_year.Text <> "" And combo_month.Text <> "" And combo_month.Text <> "combo_month" Then
-            BuildFromDate(CInt(combo_year.Text), CInt(combo_month.SelectedIndex + 1))
+            BuildFromDate(CInt(combo_year.Text), combo_month.SelectedIndex + 1)
         End If
     End Sub
     Private Sub combo_month_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs) Handles combo_month.SelectedIndexChanged
         If combo_year.Text <> "" And combo_month.Text <> "" Then
-            BuildFromDate(CInt(combo_year.Text), CInt(combo_month.SelectedIndex + 1))
+            BuildFromDate(CInt(combo_year.Text), combo_month.SelectedIndex + 1)
         End If
     End Sub
 
