@@ -31,15 +31,15 @@ Partial Public Class FrmSendSMS
         Dim result As String
 
         Try
-            If IsUserLoggedIn = 0 Then
+            If IsUserLoggedIn = False Then
                 Dim dlg_login As New FrmLogin
                 dlg_login.ShowDialog()
             End If
 
-            If (IsUserLoggedIn = 0) Then Exit Sub
+            If (IsUserLoggedIn = False) Then Exit Sub
 
 
-            If (FlashCheckBox.Checked = "True") Then
+            If (FlashCheckBox.Checked = True) Then
                 Storestr = "FLASH"
 
             End If

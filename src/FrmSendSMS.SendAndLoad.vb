@@ -493,7 +493,7 @@ Partial Public Class FrmSendSMS
             Dim loginForm As New FrmLogin
             loginForm.ShowDialog()
         End If
-        If SaveMsgChkBox.Checked = "true" Then
+        If SaveMsgChkBox.Checked = True Then
             txt_MsgName.Visible = True
             SaveMsgBtn.Visible = True
             txt_MsgName.Text = "Enter Msg Name"

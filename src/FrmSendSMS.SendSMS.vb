@@ -40,7 +40,7 @@ Partial Public Class FrmSendSMS
             blnSending = False
             ' The gateway's "tos" field is "N" unless flash is ticked, in which case it is
             ' "FLASH".
-            If FlashCheckBox.Checked = "True" Then
+            If FlashCheckBox.Checked = True Then
                 strSmsType = "FLASH"
             End If
             If optRowRange.Checked = True Then

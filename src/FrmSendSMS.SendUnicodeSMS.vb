@@ -51,7 +51,7 @@ Partial Public Class FrmSendSMS
         Dim Try_message As String = Nothing
         ' Flash messages are refused for this language path before any login or sheet access
         ' happens.
-        Dim flash As Boolean = FlashCheckBox.Checked = "True"
+        Dim flash As Boolean = FlashCheckBox.Checked
         If flash Then
             MsgBox("Language Flash SMS not supported")
             FlashCheckBox.Checked = False
