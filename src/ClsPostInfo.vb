@@ -86,10 +86,10 @@ Public Class ClsPostInfo
                 objHttpRequest.Proxy = WebRequest.GetSystemWebProxy
             Else
                 objHttpRequest.Proxy = New WebProxy(GlobalSubs.gstrProxyName, GlobalSubs.gintProxyPort)
-                Dim lc_strVal As New NetworkCredential
-                lc_strVal.UserName = GlobalSubs.gstrProxyUserName
-                lc_strVal.Password = GlobalSubs.gstrProxyUserPWD
-                objHttpRequest.Proxy.Credentials = lc_strVal
+                Dim proxyCredential As New NetworkCredential
+                proxyCredential.UserName = GlobalSubs.gstrProxyUserName
+                proxyCredential.Password = GlobalSubs.gstrProxyUserPWD
+                objHttpRequest.Proxy.Credentials = proxyCredential
                 objHttpRequest.MediaType = "text/html"
             End If
 

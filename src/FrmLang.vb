@@ -20,11 +20,11 @@ Public Class FrmLang
         '----------------------------------------------------------------[Get Language list]--------------------------------------------------------------------------- 
         If GlobalSubs.ExcelLanguages.Count = 0 Then
             Try
-                Dim getUrlResp As System.Net.HttpWebRequest
-                getUrlResp = System.Net.WebRequest.Create(GlobalSubs.GetLanguagesUrl)                                                                    'PASS LANGUAGE GET URL FOR GETTING LIST OF LANGUAGES
-                getUrlResp.Method = "GET"
-                getUrlResp.ContentType = "application/x-www-form-urlencoded"
-                Dim sr As StreamReader = New StreamReader(getUrlResp.GetResponse().GetResponseStream())                                                 'START STREAM READER FOR READING RESPONSE
+                Dim getLanguagesRequest As System.Net.HttpWebRequest
+                getLanguagesRequest = System.Net.WebRequest.Create(GlobalSubs.GetLanguagesUrl)                                                           'PASS LANGUAGE GET URL FOR GETTING LIST OF LANGUAGES
+                getLanguagesRequest.Method = "GET"
+                getLanguagesRequest.ContentType = "application/x-www-form-urlencoded"
+                Dim sr As StreamReader = New StreamReader(getLanguagesRequest.GetResponse().GetResponseStream())                                        'START STREAM READER FOR READING RESPONSE
                 Dim result As String = String.Empty
                 result = sr.ReadToEnd()
                 sr.Close()                                                                                                  'CLOSING THE READER RELEASES THE RESPONSE
