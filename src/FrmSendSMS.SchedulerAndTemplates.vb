@@ -217,7 +217,7 @@ Partial Public Class FrmSendSMS
 
         Dim poster As New ClsPostInfo(gstrServer, gintPort)
 
-        Dim nm1, txt3, result As String
+        Dim strPostData, txt3, result As String
 
         If combo_display_MsgNames.Text = "" Then
 
@@ -246,14 +246,14 @@ Partial Public Class FrmSendSMS
 
             ' Name and password are URL-encoded so characters such as & or = don't break up the
             ' form fields.
-            nm1 = "MsgName=" & Web.HttpUtility.UrlEncode(combo_display_MsgNames.Text)
-            nm1 = nm1 & "&delete=Y"
-            nm1 = nm1 & "&user=" & Web.HttpUtility.UrlEncode(Trim(gstrSMSUserName))
-            nm1 = nm1 & "&passwd=" & Web.HttpUtility.UrlEncode(Trim(gstrSMSPasswd))
-            nm1 = nm1 & "&ver=1.0"
+            strPostData = "MsgName=" & Web.HttpUtility.UrlEncode(combo_display_MsgNames.Text)
+            strPostData = strPostData & "&delete=Y"
+            strPostData = strPostData & "&user=" & Web.HttpUtility.UrlEncode(Trim(gstrSMSUserName))
+            strPostData = strPostData & "&passwd=" & Web.HttpUtility.UrlEncode(Trim(gstrSMSPasswd))
+            strPostData = strPostData & "&ver=1.0"
 
             ' Same page as saving; delete=Y asks for removal.
-            result = poster.PostInfo("SMS_Excel_1/SaveUserMessageExcel07.asp", nm1)
+            result = poster.PostInfo("SMS_Excel_1/SaveUserMessageExcel07.asp", strPostData)
 
             Select Case result
                 Case "000"
@@ -285,7 +285,7 @@ Partial Public Class FrmSendSMS
 
         Dim poster As New ClsPostInfo(gstrServer, gintPort)
 
-        Dim nm1, txt3, result, text1 As String
+        Dim strPostData, txt3, result, text1 As String
 
         text1 = txtMsg1.Text.Trim
 
@@ -312,13 +312,13 @@ Partial Public Class FrmSendSMS
             If IsUserLoggedIn = False Then
                 Exit Sub
             End If
-            nm1 = "SaveMsg=" & Web.HttpUtility.UrlEncode(text1)
-            nm1 = nm1 & "&MsgName=" & Web.HttpUtility.UrlEncode(txt_MsgName.Text)
-            nm1 = nm1 & "&user=" & Web.HttpUtility.UrlEncode(Trim(gstrSMSUserName))
-            nm1 = nm1 & "&passwd=" & Web.HttpUtility.UrlEncode(Trim(gstrSMSPasswd))
-            nm1 = nm1 & "&ver=1.0"
+            strPostData = "SaveMsg=" & Web.HttpUtility.UrlEncode(text1)
+            strPostData = strPostData & "&MsgName=" & Web.HttpUtility.UrlEncode(txt_MsgName.Text)
+            strPostData = strPostData & "&user=" & Web.HttpUtility.UrlEncode(Trim(gstrSMSUserName))
+            strPostData = strPostData & "&passwd=" & Web.HttpUtility.UrlEncode(Trim(gstrSMSPasswd))
+            strPostData = strPostData & "&ver=1.0"
 
-            result = poster.PostInfo("SMS_Excel_1/SaveUserMessageExcel07.asp", nm1)
+            result = poster.PostInfo("SMS_Excel_1/SaveUserMessageExcel07.asp", strPostData)
 
             Select Case result
                 Case "000"
